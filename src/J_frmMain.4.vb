@@ -1,0 +1,77 @@
+Partial Public Class J_frmMain
+  Inherits JKomponente.J_Form
+
+  'allgemein-----------------------------------------------------------------------------------------------------------------------
+
+  ''' <summary>
+  ''' Fills the ID labels, saves settings to init.set under strAnfangspfad, then End stops the
+  ''' process at once, so no closing events run after this.
+  ''' </summary>
+  Private Sub programmende()
+    J_lblCANdbID.Text = CANdbId.ToString
+    J_lblUnitID.Text = UnitId.ToString
+    J_lblMessageID.Text = MessageId.ToString
+    dgCANdb.NavigateBack()
+    dgCANdb.Update()
+    Setup.SpeichereEinstellungen(strAnfangspfad & "\init.set", False)
+
+    End
+  End Sub
+
+  Private Sub J_frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    PanelsAnordnen()
+  End Sub
+
+  Private Sub tmrUpdate_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrUpdate.Tick
+    ' Clicks in column 0 or 9 refresh only if a row change is also pending; both flags are cleared
+    ' first so one change triggers one UpdateSelection.
+    If blnUpdateSelectionmerker = True AndAlso _
+       ((myHitTest.Column <> 0 And myHitTest.Column <> 9) Or blnRowChangednmerker = True) Then
+      blnUpdateSelectionmerker = False
+      blnRowChangednmerker = False
+      UpdateSelection()
+    End If
+  End Sub
+
+  Private Sub mnuCANdb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCANdb.Click
+    ' Refuses to uncheck the only active view, so at least one panel always stays shown.
+    If mnuCANdb.Checked = True And mnuAuswahl.Checked = False Then Exit Sub
+    mnuCANdb.Checked = Not mnuCANdb.Checked
+    J_chbAnsichtCANdb.Checked = mnuCANdb.Checked
+    PanelsAnordnen()
+  End Sub
+
+  Private Sub mnuAuswahl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAuswahl.Click
+    If mnuAuswahl.Checked = True And mnuCANdb.Checked = False Then Exit Sub
+    mnuAuswahl.Checked = Not mnuAuswahl.Checked
+    J_chbAnsichtSelection.Checked = mnuAuswahl.Checked
+    PanelsAnordnen()
+  End Sub
+
+  Private Sub PanelsAnordnen()
+    If mnuCANdb.Checked = True Then
+      Panel2.Height = Me.ClientSize.Height
+      Panel2.Top = 0
+      Panel2.Visible = True
+      Panel1.Visible = False
+    End If
+
+    If mnuAuswahl.Checked = True Then
+      Panel1.Height = Me.ClientSize.Height
+      Panel1.Top = 0
+      Panel1.Visible = True
+      Panel2.Visible = False
+    End If
+
+    ' Runs last so that when both views are checked it overrides the full-height layouts above.
+    If mnuCANdb.Checked = True And mnuAuswahl.Checked = True Then
+      ' For example, a height of 400 gives 399 / 2 = 199.5, which CInt rounds to even, giving 200.
+      Panel2.Height = CInt((Me.ClientSize.Height - 1) / 2)
+      Panel1.Top = Panel2.Top + Panel2.Height
+      Panel1.Height = Panel2.Height
+      Panel1.Visible = True
+      Panel2.Visible = True
+    End If
+  End Sub
+
+End Class
