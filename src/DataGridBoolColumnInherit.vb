@@ -1,0 +1,7 @@
+''' <summary>
+''' The check-box column of the CANdb grid (AddColumn).
+''' </summary>
+Public Class DataGridBoolColumnInherit
+    Inherits DataGridBoolColumn
+
+End Class

@@ -1,0 +1,130 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports ADCANdb.main
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program as main.vb starts it, on a UI thread of its own, behind the licence dialog, which
+''' this side closes with OK. The forms are module main's; every test of a run shares them.
+''' </summary>
+Public NotInheritable Class Programm
+
+    Private Shared mThread As Thread
+    Private Shared ReadOnly mBereit As New ManualResetEvent(False)
+
+    ''' <summary>The texts of the message boxes answered since the last Tue.</summary>
+    Public Shared ReadOnly Meldungen As New List(Of String)
+
+    ''' <summary>The folder of the program, of init.set and of the help files.</summary>
+    Public Shared ReadOnly Property Ordner As String
+        Get
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Get
+    End Property
+
+    ''' <summary>Starts the program once, from no init.set.</summary>
+    Public Shared Sub Starte()
+        SyncLock mBereit
+            If mThread IsNot Nothing Then Return
+            File.Delete(Path.Combine(Ordner, "init.set"))
+            mThread = New Thread(AddressOf Lauf)
+            mThread.SetApartmentState(ApartmentState.STA)
+            mThread.IsBackground = True
+            mThread.Start()
+            If Not mBereit.WaitOne(60000) Then Throw New TimeoutException("The main window did not open.")
+        End SyncLock
+    End Sub
+
+    Private Shared Sub Lauf()
+        SchliesseLizenzdialog()
+        AddHandler frmMain.Shown, Sub() mBereit.Set()
+        ' as Sub Main does
+        frmMain.HilfeFile_D = CurDir() & "\ADcandb_ger.pdf"
+        frmMain.Hilfedatei = "ADcandb_eng"
+        frmMain.ShowDialog()
+    End Sub
+
+    ''' <summary>Closes the next licence dialog with OK, the way the tests begin behind it.</summary>
+    Public Shared Sub SchliesseLizenzdialog()
+        Dim tmr As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In New ArrayList(Application.OpenForms)
+                                     If TypeOf frm Is frmLicenceKey Then
+                                         tmr.Stop()
+                                         frm.DialogResult = DialogResult.OK
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>Reads a value on the UI thread.</summary>
+    Public Shared Function Lies(Of T)(ByVal wert As Func(Of T)) As T
+        Starte()
+        Return CType(frmMain.Invoke(wert), T)
+    End Function
+
+    ''' <summary>
+    ''' Runs aktion on the UI thread. Each modal window that it opens goes, in turn, to the next
+    ''' answer; a window with no answer left is cancelled and fails the test.
+    ''' </summary>
+    Public Shared Sub Tue(ByVal aktion As Action, ByVal ParamArray antworten() As Action(Of Form))
+        Starte()
+        Dim offen As New Queue(Of Action(Of Form))(antworten)
+        Dim unerwartet As New List(Of String)
+        Meldungen.Clear()
+        frmMain.Invoke(Sub()
+                           Dim gesehen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+                           Dim tmr As New System.Windows.Forms.Timer With {.Interval = 50}
+                           AddHandler tmr.Tick, Sub()
+                                                    For Each frm As Form In New ArrayList(Application.OpenForms)
+                                                        If gesehen.Contains(frm) OrElse Not frm.Modal OrElse Not frm.Visible Then Continue For
+                                                        gesehen.Add(frm)
+                                                        Dim feld As FieldInfo = frm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                                        If feld IsNot Nothing Then Meldungen.Add(CStr(feld.GetValue(frm)))
+                                                        If offen.Count = 0 Then
+                                                            unerwartet.Add(frm.Text & ": " & If(feld Is Nothing, "", CStr(feld.GetValue(frm))))
+                                                            frm.DialogResult = DialogResult.Cancel
+                                                        Else
+                                                            offen.Dequeue()(frm)
+                                                        End If
+                                                    Next
+                                                End Sub
+                           tmr.Start()
+                           Try
+                               aktion()
+                           Finally
+                               tmr.Dispose()
+                           End Try
+                       End Sub)
+        Assert.Empty(unerwartet)
+        Assert.Empty(offen)
+    End Sub
+
+    Public Shared ReadOnly Ja As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.Yes
+    Public Shared ReadOnly Nein As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.No
+    Public Shared ReadOnly OK As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.OK
+    Public Shared ReadOnly Abbrechen As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.Cancel
+
+    ''' <summary>Types strDatei into a file dialog's file-name box and presses its Open or Save button.</summary>
+    Public Shared Function Datei(ByVal strDatei As String) As Action(Of Form)
+        Return Sub(frm)
+                   Dim kinder As List(Of Control) = Alle(frm)
+                   Dim feld As ComboBox = kinder.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.Text = "")
+                   feld.Text = strDatei
+                   kinder.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
+               End Sub
+    End Function
+
+    Public Shared Function Alle(ByVal behaelter As Control) As List(Of Control)
+        Dim liste As New List(Of Control)
+        For Each c As Control In behaelter.Controls
+            liste.Add(c)
+            liste.AddRange(Alle(c))
+        Next
+        Return liste
+    End Function
+
+End Class
