@@ -214,8 +214,13 @@ Partial Public Class J_frmMain
     Private Sub mnu_Help_D(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp_D.Click
 
         ' Process.Start opens the file with the program the shell associates with its extension
-        ' and throws if the file cannot be opened.
-        System.Diagnostics.Process.Start(HilfeFile_D)
+        ' and throws if the file cannot be opened. Mono's Process.Start runs the file instead, so
+        ' on Unix the file (with '/' for '\') goes to the desktop's opener, xdg-open.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & HilfeFile_D.Replace("\", "/") & """")
+        Else
+            System.Diagnostics.Process.Start(HilfeFile_D)
+        End If
 
     End Sub
 

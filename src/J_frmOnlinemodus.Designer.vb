@@ -448,7 +448,7 @@ Partial Class J_frmOnlinemodus
         Me.J_nmbDeviceNoBuffer.Location = New System.Drawing.Point(212, 3)
         Me.J_nmbDeviceNoBuffer.Maximum = 10000000
         Me.J_nmbDeviceNoBuffer.Minimum = 1
-        Me.J_nmbDeviceNoBuffer.Name = "J_nmbModuladresse_BM"
+        Me.J_nmbDeviceNoBuffer.Name = "J_nmbDeviceNoBuffer"
         Me.J_nmbDeviceNoBuffer.PruefeMaximum = True
         Me.J_nmbDeviceNoBuffer.PruefeMinimum = True
         Me.J_nmbDeviceNoBuffer.Size = New System.Drawing.Size(100, 20)

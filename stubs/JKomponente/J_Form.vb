@@ -175,12 +175,18 @@ Namespace JKomponente
             ButtonsAnordnen()
         End Sub
 
-        ''' <summary>F1 opens Hilfedatei (".pdf" when it has no extension) beside the program.</summary>
+        ''' <summary>F1 opens Hilfedatei (".pdf" when it has no extension) beside the program; on Unix
+        ''' through xdg-open, as Mono's Process.Start runs a document instead of opening it.</summary>
         Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
             If keyData = Keys.F1 AndAlso Hilfedatei <> "" Then
                 Dim strDatei As String = Hilfedatei
                 If Path.GetExtension(strDatei) = "" Then strDatei &= ".pdf"
-                Process.Start(Path.Combine(Application.StartupPath, strDatei))
+                strDatei = Path.Combine(Application.StartupPath, strDatei)
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    Process.Start("xdg-open", """" & strDatei & """")
+                Else
+                    Process.Start(strDatei)
+                End If
                 Return True
             End If
             Return MyBase.ProcessCmdKey(msg, keyData)

@@ -127,4 +127,29 @@ Public NotInheritable Class Programm
         Return liste
     End Function
 
+    ''' <summary>A data file of the tests, by its name.</summary>
+    Public Shared Function Daten(ByVal strName As String) As String
+        Return Path.Combine(Ordner, "Daten", strName)
+    End Function
+
+    ''' <summary>A new empty folder for the files of one test.</summary>
+    Public Shared Function NeuerOrdner() As String
+        Dim strOrdner As String = Path.Combine(Path.GetTempPath, "ADCANdb." & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(strOrdner)
+        Return strOrdner
+    End Function
+
+    ''' <summary>Drills into a row of the CANdb grid as a click on its link does: the MouseDown's hit
+    ''' test on that row, then the navigation.</summary>
+    Public Shared Sub Oeffne(ByVal intZeile As Integer, ByVal strRelation As String)
+        Dim rechteck As Rectangle = frmMain.dgCANdb.GetCellBounds(intZeile, 1)
+        frmMain.myHitTest = frmMain.dgCANdb.HitTest(rechteck.X + 2, rechteck.Y + 2)
+        frmMain.dgCANdb.NavigateTo(intZeile, strRelation)
+    End Sub
+
+    ''' <summary>Clicks a J_Form's OK or Cancel button.</summary>
+    Public Shared Sub Knopf(ByVal frm As Form, ByVal strName As String)
+        DirectCast(frm.Controls(strName), Button).PerformClick()
+    End Sub
+
 End Class
