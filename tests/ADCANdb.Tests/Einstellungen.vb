@@ -40,4 +40,121 @@ Public Class Einstellungen
         Assert.Equal("1", Schritte.Bericht(strOrdner)("CANdbRows"))
     End Sub
 
+    <Fact>
+    Public Sub SaveSetupAsWritesTheChosenFileAndShowsItInTheTitle()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")
+        NeuMitMotor()
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
+        Assert.Contains("CANdbRows=1", File.ReadAllLines(strDatei))
+        Assert.EndsWith(strDatei, Lies(Function() frmMain.Text))
+    End Sub
+
+    <Fact>
+    Public Sub OpenSetupBringsBackTablesSelectionsAndOptions()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")
+        NeuMitMotor()
+        Tue(Sub()
+                frmMain.mnuAlleAktivieren.PerformClick()
+                frmADwin.J_nmbKanalnummer.IntegerWert = 2
+            End Sub)
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
+        Neu()
+        Tue(Sub() frmADwin.J_nmbKanalnummer.IntegerWert = 1)
+        Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Datei(strDatei))
+        Assert.Equal(6, Lies(Function() frmMain.tSignal.Select("SignalAktiv").Length))
+        Assert.Equal(6, Lies(Function() frmMain.tSelection.Rows.Count))
+        Assert.Equal(2, Lies(Function() frmADwin.J_nmbKanalnummer.IntegerWert))
+    End Sub
+
+    <Fact>
+    Public Sub SaveSetupWritesTheFileNamedInTheTitle()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")
+        NeuMitMotor()
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
+        Tue(Sub()
+                frmOnlineModus.J_NmbBaudrate.IntegerWert = 125000
+                frmMain.mnuSetupSpeichern.PerformClick()
+            End Sub)
+        Assert.Contains("J_frmOnlinemodus.J_NmbBaudrate=125000", File.ReadAllLines(strDatei))
+    End Sub
+
+    <Fact>
+    Public Sub CancelInTheSetupDialogsChangesNothing()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")
+        NeuMitMotor()
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
+        Neu()
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Abbrechen)
+        Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Abbrechen)
+        Assert.Equal(0, Lies(Function() frmMain.tCANdb.Rows.Count))
+        Assert.Contains("CANdbRows=1", File.ReadAllLines(strDatei))
+        Assert.Equal(strDatei, Lies(Function() frmMain.Setup.Dateiname))
+    End Sub
+
+    <Fact>
+    Public Sub BusMonitorOptionsRefuseOneDataNumberTwice()
+        Dim intFloat As Integer = Lies(Function() frmOnlineModus.J_nmbFloatData.IntegerWert)
+        Tue(Sub() frmMain.mnuOnlinemodus.PerformClick(),
+            Sub(frm)
+                frmOnlineModus.J_nmbFloatData.IntegerWert = frmOnlineModus.J_nmbLongData.IntegerWert
+                Assert.Equal(intFloat, frmOnlineModus.J_nmbFloatData.IntegerWert)
+                Knopf(frm, "btnAbbrechen")
+            End Sub,
+            OK)
+        Assert.Contains("It is not possible to use the same DATA twice.", Meldungen)
+    End Sub
+
+    <Fact>
+    Public Sub BusMonitorOptionsCancelUndoesAndOKKeeps()
+        Dim intBaudrate As Integer = Lies(Function() frmOnlineModus.J_NmbBaudrate.IntegerWert)
+        Tue(Sub() frmMain.mnuOnlinemodus.PerformClick(),
+            Sub(frm)
+                frmOnlineModus.J_NmbBaudrate.IntegerWert = 250000
+                Knopf(frm, "btnAbbrechen")
+            End Sub)
+        Assert.Equal(intBaudrate, Lies(Function() frmOnlineModus.J_NmbBaudrate.IntegerWert))
+        Tue(Sub() frmMain.mnuOnlinemodus.PerformClick(),
+            Sub(frm)
+                frmOnlineModus.J_NmbBaudrate.IntegerWert = 250000
+                Knopf(frm, "btnOK")
+            End Sub)
+        Assert.Equal(250000, Lies(Function() frmOnlineModus.J_NmbBaudrate.IntegerWert))
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsNameAndVersion()
+        Dim strText As String = ""
+        Tue(Sub() frmMain.mnuAbout.PerformClick(),
+            Sub(frm)
+                strText = frm.Text & " " & Alle(frm).OfType(Of Label).First.Text
+                frm.DialogResult = DialogResult.OK
+            End Sub)
+        Assert.Contains("About ADCANdb", strText)
+        Assert.Contains("Version 1.0.0", strText)
+    End Sub
+
+    <Fact>
+    Public Sub HelpOpensTheHelpDocuments()
+        Dim strOrdner As String = NeuerOrdner()
+        Dim strProtokoll As String = Path.Combine(strOrdner, "geoeffnet.txt")
+        File.WriteAllText(Path.Combine(strOrdner, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> " & strProtokoll & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(strOrdner, "xdg-open")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", strOrdner & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Tue(Sub() frmMain.mnuHelp_D.PerformClick())
+        ' F1 as the X server hands the key to the focused control (Help english sends it with SendKeys,
+        ' which needs the active window that a window manager names)
+        Tue(Sub()
+                Dim taste As Message = Message.Create(frmMain.dgCANdb.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)
+                frmMain.dgCANdb.PreProcessMessage(taste)
+            End Sub)
+        Dim geoeffnet() As String = {}
+        For intVersuch As Integer = 1 To 50
+            If File.Exists(strProtokoll) Then geoeffnet = File.ReadAllLines(strProtokoll)
+            If geoeffnet.Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({Path.Combine(Ordner, "ADcandb_ger.pdf"), Path.Combine(Ordner, "ADcandb_eng.pdf")}, geoeffnet)
+        Assert.All(geoeffnet, Sub(d) Assert.True(File.Exists(d)))
+    End Sub
+
 End Class

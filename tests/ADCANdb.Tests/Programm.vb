@@ -88,7 +88,17 @@ Public NotInheritable Class Programm
                                                             unerwartet.Add(frm.Text & ": " & If(feld Is Nothing, "", CStr(feld.GetValue(frm))))
                                                             frm.DialogResult = DialogResult.Cancel
                                                         Else
-                                                            offen.Dequeue()(frm)
+                                                            ' posted, so that the timer goes on while the answer opens a dialog
+                                                            Dim antwort As Action(Of Form) = offen.Dequeue()
+                                                            Dim fenster As Form = frm
+                                                            frm.BeginInvoke(Sub()
+                                                                                Try
+                                                                                    antwort(fenster)
+                                                                                Catch ex As Exception
+                                                                                    unerwartet.Add(ex.ToString)
+                                                                                    fenster.DialogResult = DialogResult.Cancel
+                                                                                End Try
+                                                                            End Sub)
                                                         End If
                                                     Next
                                                 End Sub
@@ -150,6 +160,17 @@ Public NotInheritable Class Programm
     ''' <summary>Clicks a J_Form's OK or Cancel button.</summary>
     Public Shared Sub Knopf(ByVal frm As Form, ByVal strName As String)
         DirectCast(frm.Controls(strName), Button).PerformClick()
+    End Sub
+
+    ''' <summary>File > New, answered Yes: no CANdb is loaded.</summary>
+    Public Shared Sub Neu()
+        Tue(Sub() frmMain.mnuNew.PerformClick(), Ja)
+    End Sub
+
+    ''' <summary>File > New, then Motor.dbc loaded as File > Open CANdb does it.</summary>
+    Public Shared Sub NeuMitMotor()
+        Neu()
+        Tue(Sub() frmMain.ladeCANdb(False, Daten("Motor.dbc"), False))
     End Sub
 
 End Class
