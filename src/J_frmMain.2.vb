@@ -74,6 +74,7 @@ Partial Public Class J_frmMain
         DateiLesen.strDBCsignaltypes(0) = "DST_Signed"
         DateiLesen.strDBCsignaltypes(1) = "DST_Unsigned"
         DateiLesen.strDBCsignaltypes(2) = "DST_Float"
+        DateiLesen.strDBCsignaltypes(3) = "DST_Double"
 
         '------------------------------------------ DataSets ------------------------------------------
 

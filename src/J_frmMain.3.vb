@@ -516,7 +516,7 @@ Partial Public Class J_frmMain
         End If
     End Sub
 
-    Private Sub dgSelection_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub dgSelection_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgSelection.MouseDown
         Try
             Dim strZellwert As String
             strZellwert = CStr(CType(sender, datagrid_custom).Item(myHitTest.Row, 0))

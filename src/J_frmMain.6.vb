@@ -508,7 +508,7 @@ Partial Public Class J_frmMain
     End Sub
 #End Region
 
-    Private Sub dgSelection_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgSelection_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSelection.CurrentCellChanged
         Try
             If Not myHitTest Is Nothing Then
                 ' The read only probes the hit row; if it throws, the caret moves up one row.
@@ -519,7 +519,7 @@ Partial Public Class J_frmMain
         End Try
     End Sub
 
-    Private Sub dgSelection_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub dgSelection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgSelection.Click
         Try
             Dim tmp As String = CStr(CType(sender, datagrid_custom)(myHitTest.Row, 0))
         Catch
@@ -583,6 +583,11 @@ Partial Public Class J_frmMain
 #Region "Menu Neue Datei wird aktive"
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
         If MsgBox("Do you want to delete all settings?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+            ' Back to the top level first: Mono's grid hangs when the rows that it shows lose
+            ' their parent rows.
+            dgCANdb.NavigateBack()
+            dgCANdb.NavigateBack()
+            dgCANdb.NavigateBack()
             ' Runs Count times and always deletes the first row.
             For i As Long = 1 To myDataSet.Tables("CANdb").Rows.Count
                 myDataSet.Tables("CANdb").Rows(0).Delete()

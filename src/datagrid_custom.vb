@@ -1,10 +1,11 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The grids of the main window. Mono's DataGrid (Linux) leaves undone three things that the
-''' CANdb grid relies on: it shows no relation links in a table style that has its own columns, it
-''' throws when it navigates into a table that has a table style (it lays out the new table before
-''' it has made its rows), and it never raises Navigate. The members after PreProcessMessage do
+''' The grids of the main window. Mono's DataGrid (Linux) leaves undone what the CANdb grid relies
+''' on: it shows no relation links in a table style that has its own columns, it navigates into the
+''' current row instead of the row it is told, it throws when it navigates into a table that has a
+''' table style (it lays out the new table before it has made its rows), it never raises Navigate,
+''' and its list managers throw when a row above a navigated level changes. The members after PreProcessMessage do
 ''' them there; on .NET the fields are not found, and the grid's own Navigate is passed on.
 ''' </summary>
 Public Class datagrid_custom
@@ -12,6 +13,9 @@ Public Class datagrid_custom
 
     Private Shared ReadOnly fiBerechnung As Reflection.FieldInfo = GetType(DataGrid).GetField("in_calc_grid_areas", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
     Private Shared ReadOnly fiRelationen As Reflection.FieldInfo = GetType(DataGridTableStyle).GetField("table_relations", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Private Shared ReadOnly typVerwandt As Type = GetType(CurrencyManager).Assembly.GetType("System.Windows.Forms.RelatedCurrencyManager")
+    Private Shared ReadOnly fiEltern As Reflection.FieldInfo = If(typVerwandt Is Nothing, Nothing, typVerwandt.GetField("parent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance))
+    Private ReadOnly gesichert As New HashSet(Of BindingManagerBase)
     Private blnGemeldet As Boolean
 
     Public Shadows Event Navigate As NavigateEventHandler
@@ -42,6 +46,7 @@ Public Class datagrid_custom
     Public Shadows Sub NavigateTo(ByVal rowNumber As Integer, ByVal relationName As String)
         Dim strVorher As String = Vorher(True)
         Try
+            Zeile(rowNumber)
             MyBase.NavigateTo(rowNumber, relationName)
         Finally
             Nachher(strVorher)
@@ -57,10 +62,15 @@ Public Class datagrid_custom
         End Try
     End Sub
 
-    ''' <summary>A click on a relation link navigates forward, and on the back button back.</summary>
+    ''' <summary>A click on a relation link (in an expanded row) navigates forward into that row, and
+    ''' on the back button back.</summary>
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         Dim strVorher As String = Vorher(True)
         Try
+            Dim treffer As HitTestInfo = HitTest(e.X, e.Y)
+            If treffer.Type = HitTestType.Cell AndAlso treffer.Row >= 0 AndAlso treffer.Row < ListManager.Count AndAlso IsExpanded(treffer.Row) Then
+                Zeile(treffer.Row)
+            End If
             MyBase.OnMouseDown(e)
         Finally
             Nachher(strVorher)
@@ -76,6 +86,11 @@ Public Class datagrid_custom
         End Try
     End Sub
 
+    ''' <summary>Makes a row current; Mono navigates into the current row, whatever row it is told.</summary>
+    Private Sub Zeile(ByVal intZeile As Integer)
+        If ListManager IsNot Nothing AndAlso intZeile < ListManager.Count Then ListManager.Position = intZeile
+    End Sub
+
     ''' <summary>Holds Mono's layout back while the grid may navigate forward (it has no rows then).</summary>
     Private Function Vorher(ByVal blnLayoutAufhalten As Boolean) As String
         blnGemeldet = False
@@ -89,9 +104,32 @@ Public Class datagrid_custom
             fiBerechnung.SetValue(Me, False)
             PerformLayout()
         End If
+        Sichere()
         If Not blnGemeldet AndAlso DataMember <> strVorher Then
             RaiseEvent Navigate(Me, New NavigateEventArgs(DataMember.Length > strVorher.Length))
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono's list manager of a child table re-reads its parent's current row while the parent is
+    ''' being re-filled (another row above was chosen) and has none yet, and throws. Its handler is
+    ''' wrapped so that it waits for the parent's row, which follows at once.
+    ''' </summary>
+    Private Sub Sichere()
+        If fiEltern Is Nothing OrElse DataSource Is Nothing Then Exit Sub
+        Dim strMember As String = ""
+        For Each strTeil As String In DataMember.Split("."c)
+            strMember = If(strMember = "", strTeil, strMember & "." & strTeil)
+            If Not BindingContext.Contains(DataSource, strMember) Then Continue For
+            Dim manager As BindingManagerBase = BindingContext(DataSource, strMember)
+            If Not typVerwandt.IsInstanceOfType(manager) OrElse Not gesichert.Add(manager) Then Continue For
+            Dim eltern As BindingManagerBase = CType(fiEltern.GetValue(manager), BindingManagerBase)
+            Dim original As EventHandler = CType([Delegate].CreateDelegate(GetType(EventHandler), manager, "parent_PositionChanged"), EventHandler)
+            RemoveHandler eltern.PositionChanged, original
+            AddHandler eltern.PositionChanged, Sub(sender As Object, e As EventArgs)
+                                                   If eltern.Position >= 0 Then original(sender, e)
+                                               End Sub
+        Next
     End Sub
 
     ''' <summary>Gives the table style of the shown table its relation links.</summary>

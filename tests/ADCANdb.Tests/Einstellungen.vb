@@ -22,8 +22,8 @@ Public Class Einstellungen
         Assert.True(File.Exists(Path.Combine(strOrdner, "init.set")))
         Dim bericht As Dictionary(Of String, String) = Schritte.Bericht(strOrdner)
         Assert.Equal("1", bericht("CANdbRows"))
-        Assert.Equal("6", bericht("SignalAktiv"))
-        Assert.Equal("6", bericht("SelectionRows"))
+        Assert.Equal("7", bericht("SignalAktiv"))
+        Assert.Equal("7", bericht("SelectionRows"))
         Assert.Equal("0 1 -1", bericht("IDs"))
         Assert.Equal("CANdb.CANdbToUnit.UnitToMessage 1", bericht("Ansicht"))
         Assert.Equal("64 C8 200", bericht("MessageIDs"))
@@ -61,8 +61,8 @@ Public Class Einstellungen
         Neu()
         Tue(Sub() frmADwin.J_nmbKanalnummer.IntegerWert = 1)
         Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Datei(strDatei))
-        Assert.Equal(6, Lies(Function() frmMain.tSignal.Select("SignalAktiv").Length))
-        Assert.Equal(6, Lies(Function() frmMain.tSelection.Rows.Count))
+        Assert.Equal(7, Lies(Function() frmMain.tSignal.Select("SignalAktiv").Length))
+        Assert.Equal(7, Lies(Function() frmMain.tSelection.Rows.Count))
         Assert.Equal(2, Lies(Function() frmADwin.J_nmbKanalnummer.IntegerWert))
     End Sub
 

@@ -118,11 +118,12 @@ Public NotInheritable Class Programm
     Public Shared ReadOnly OK As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.OK
     Public Shared ReadOnly Abbrechen As Action(Of Form) = Sub(frm) frm.DialogResult = DialogResult.Cancel
 
-    ''' <summary>Types strDatei into a file dialog's file-name box and presses its Open or Save button.</summary>
+    ''' <summary>Types strDatei into a file dialog's file-name box (its plain combo box that takes typing) and
+    ''' presses its Open or Save button.</summary>
     Public Shared Function Datei(ByVal strDatei As String) As Action(Of Form)
         Return Sub(frm)
                    Dim kinder As List(Of Control) = Alle(frm)
-                   Dim feld As ComboBox = kinder.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.Text = "")
+                   Dim feld As ComboBox = kinder.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
                    feld.Text = strDatei
                    kinder.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open" OrElse b.Text.Replace("&", "") = "Save").PerformClick()
                End Sub
@@ -172,5 +173,28 @@ Public NotInheritable Class Programm
         Neu()
         Tue(Sub() frmMain.ladeCANdb(False, Daten("Motor.dbc"), False))
     End Sub
+
+    ''' <summary>Clicks a cell of a grid as the mouse does: down, click, up.</summary>
+    Public Shared Sub Klicke(ByVal grid As DataGrid, ByVal intZeile As Integer, ByVal intSpalte As Integer)
+        Dim zelle As Rectangle = grid.GetCellBounds(intZeile, intSpalte)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, zelle.X + zelle.Width \ 2, zelle.Y + zelle.Height \ 2, 0)
+        Melde(grid, "OnMouseDown", e)
+        Melde(grid, "OnClick", e)
+        Melde(grid, "OnMouseUp", e)
+    End Sub
+
+    ''' <summary>The mouse leaves the grid.</summary>
+    Public Shared Sub Verlasse(ByVal grid As DataGrid)
+        Melde(grid, "OnMouseLeave", EventArgs.Empty)
+    End Sub
+
+    Private Shared Sub Melde(ByVal steuerelement As Control, ByVal strMethode As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(strMethode, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(steuerelement, {e})
+    End Sub
+
+    ''' <summary>The rows of a table that the filter selects.</summary>
+    Public Shared Function Zeilen(ByVal tabelle As DataTable, ByVal strFilter As String) As DataRow()
+        Return Lies(Function() tabelle.Select(strFilter))
+    End Function
 
 End Class
