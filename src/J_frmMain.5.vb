@@ -461,6 +461,8 @@ Partial Public Class J_frmMain
                                     If Variablen.intAktMessagebox > 15 Then
                                         MsgBox("There are to many messages for fix allocation of the messageboxes." & vbCrLf & "The creation of the include file will be stopped.", MsgBoxStyle.OkOnly, "Configurationerror")
 
+                                        ' The progress window closes with the run.
+                                        frmProgress.Dispose()
                                         Exit Sub
                                     End If
                                 End If
@@ -1789,6 +1791,8 @@ Partial Public Class J_frmMain
                 ' it.
                 If is11bitID = False Then
                     MsgBox("It is not possible to mix 11 bit and 29 bit ID in dynamic mode.", MsgBoxStyle.OkOnly, "Error")
+                    ' The progress window closes with the run.
+                    frmProgress.Dispose()
                     Exit Sub
                 End If
             End If
@@ -1816,16 +1820,14 @@ Partial Public Class J_frmMain
                         If IncludeKopfArray(l).ToString = IncludeKopfArray(k).ToString AndAlso IncludeKopfArray(l).ToString <> "" AndAlso l <> k Then
                             MsgBox("The Selection causes functions with the same name." & vbCrLf & "The creation of the file will be stopped." & vbCrLf & " The first double function is:" & vbCrLf & IncludeKopfArray(l).ToString, MsgBoxStyle.OkOnly, "Bug")
                             FunktionsOutPdm.Close()
+                            ' The progress window closes with the run.
+                            frmProgress.Dispose()
                             Exit Sub
                         End If
                     Next
                 Next
-                ' The start moves one character at a time until no backslash remains, leaving the
-                ' bare file name: "C:\p\Motor.inc" ends as "Motor.inc".
-                Do
-                    CodeLine = Mid(strFilename, GlobalOrLocaleVariablenzaehler)
-                    inc(GlobalOrLocaleVariablenzaehler)
-                Loop While InStr(CodeLine, "\") <> 0
+                ' The bare file name: "C:\p\Motor.inc" gives "Motor.inc".
+                CodeLine = Path.GetFileName(strFilename)
 
                 ' The name is cut at the first point: "Motor.v2.inc" gives "Motor". A file name
                 ' without a point makes the length -1, and Mid throws.
@@ -1960,12 +1962,9 @@ Partial Public Class J_frmMain
                         ' name is cut before ".dbc", ignoring case, so ...\Motor.DBC becomes
                         ' folder ADcandb_Motor. A name without ".dbc" makes the length -1, and Mid
                         ' throws.
-                        strCANdbFile = Mid(line, InStr(line, "CANdbName:") + 10)
-                        Do While InStr(strCANdbFile, "\") <> 0
-                            strCANdbFile = Mid(strCANdbFile, InStr(strCANdbFile, "\") + 1)
-                        Loop
+                        strCANdbFile = Path.GetFileName(Mid(line, InStr(line, "CANdbName:") + 10))
                         strCANdbFile = Mid(strCANdbFile, 1, InStr(strCANdbFile, ".dbc", CompareMethod.Text) - 1)
-                        CANdbName = strFilename & "\ADcandb_" & strCANdbFile
+                        CANdbName = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
                         ' CreateDirectory does nothing when the folder already exists, so several
                         ' messages of one CANdb share it.
                         System.IO.Directory.CreateDirectory(CANdbName)
@@ -2009,14 +2008,11 @@ Partial Public Class J_frmMain
                 For Each line As String In SimulinkWriteCodeArray
                     blnKopfzeileWrite = False
                     If InStr(line, "CANdbName:") <> 0 Then
-                        strCANdbFile = Mid(line, InStr(line, "CANdbName:") + 10)
-                        Do While InStr(strCANdbFile, "\") <> 0
-                            strCANdbFile = Mid(strCANdbFile, InStr(strCANdbFile, "\") + 1)
-                        Loop
+                        strCANdbFile = Path.GetFileName(Mid(line, InStr(line, "CANdbName:") + 10))
                         strCANdbFile = Mid(strCANdbFile, 1, InStr(strCANdbFile, ".dbc", CompareMethod.Text) - 1)
                         ' The folder is created only in the read pass, so that pass must run
                         ' before this one.
-                        CANdbName = strFilename & "\ADcandb_" & strCANdbFile
+                        CANdbName = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
                         blnKopfzeileWrite = True
                     End If
                     If InStr(line, "function ") <> 0 Then

@@ -15,8 +15,8 @@ Namespace JKomponente
         Public Property Speichern As Boolean = True
         ''' <summary>False leaves the label out of the remembered values.</summary>
         Public Property Merken As Boolean = True
-        ''' <summary>The start text; Nothing keeps the text that the label has.</summary>
-        Public Property StandardWert As String
+        ''' <summary>The start text.</summary>
+        Public Property StandardWert As String = ""
 
         Friend Function LadenAbgebrochen(ByVal Verwaltung As J_Verwaltung) As Boolean
             Dim e As New CancelEventArgs
@@ -34,7 +34,7 @@ Namespace JKomponente
         End Property
 
         Private Sub SetzeStandardwert() Implements IJKomponente.SetzeStandardwert
-            If StandardWert IsNot Nothing Then Text = StandardWert
+            Text = StandardWert
         End Sub
 
     End Class
