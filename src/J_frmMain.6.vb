@@ -66,7 +66,7 @@ Partial Public Class J_frmMain
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold II" Then dinrich = " /SGII "
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro" Then dinrich = " /SP "
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro II" Then dinrich = " /SPII "
-                            aruargument = "/M /LG /" & Prozessor & dinrich & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN1 /PH /PD3000 /V1"
+                            aruargument = "/M /LG /" & Prozessor & dinrich & """" & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN1 /PH /PD3000 /V1"
                             ' Process.Start returns without waiting for the compiler, so
                             ' completion is detected by polling for its output files.
                             System.Diagnostics.Process.Start(cmpdirectory, aruargument)

@@ -206,9 +206,9 @@ Partial Public Class J_frmMain
 
 
     Private Sub mnu_Help_F1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp_F1.Click
-        ' Injects an F1 keystroke into the active window so the normal F1 help handling runs; the
-        ' form must have focus when the menu closes.
-        SendKeys.Send("{F1}")
+        ' Hands F1 to the form's key handling, so that the normal F1 help handling runs. SendKeys
+        ' needs an active window, and Mono's SendKeys sends "{F1}" as the key P.
+        ProcessCmdKey(New Message, Keys.F1)
     End Sub
 
     Private Sub mnu_Help_D(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuHelp_D.Click

@@ -12,7 +12,7 @@ Public Class J_frmOnlinemodus
         AddHandler NachLade, AddressOf J_frmOnlinemodus_NachLade
     End Sub
 
-    Private Sub J_ChbOnlineZulassen_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub J_ChbOnlineZulassen_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles J_ChbOnlineZulassen.CheckedChanged
         Dim blnSicher As MsgBoxResult = MsgBoxResult.Yes
 
         ' The prompt appears only while this form is active and the box becomes checked. Setting

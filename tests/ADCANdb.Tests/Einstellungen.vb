@@ -141,12 +141,7 @@ Public Class Einstellungen
         Process.Start("chmod", "+x " & Path.Combine(strOrdner, "xdg-open")).WaitForExit()
         Environment.SetEnvironmentVariable("PATH", strOrdner & ":" & Environment.GetEnvironmentVariable("PATH"))
         Tue(Sub() frmMain.mnuHelp_D.PerformClick())
-        ' F1 as the X server hands the key to the focused control (Help english sends it with SendKeys,
-        ' which needs the active window that a window manager names)
-        Tue(Sub()
-                Dim taste As Message = Message.Create(frmMain.dgCANdb.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)
-                frmMain.dgCANdb.PreProcessMessage(taste)
-            End Sub)
+        Tue(Sub() frmMain.mnuHelp_F1.PerformClick())
         Dim geoeffnet() As String = {}
         For intVersuch As Integer = 1 To 50
             If File.Exists(strProtokoll) Then geoeffnet = File.ReadAllLines(strProtokoll)

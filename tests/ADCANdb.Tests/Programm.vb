@@ -197,4 +197,43 @@ Public NotInheritable Class Programm
         Return Lies(Function() tabelle.Select(strFilter))
     End Function
 
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XOpenDisplay(ByVal strName As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XDefaultRootWindow(ByVal display As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XInternAtom(ByVal display As IntPtr, ByVal strName As String, ByVal blnNurVorhandene As Boolean) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XChangeProperty(ByVal display As IntPtr, ByVal fenster As IntPtr, ByVal eigenschaft As IntPtr, ByVal typ As IntPtr, ByVal intFormat As Integer, ByVal intModus As Integer, ByRef wert As IntPtr, ByVal intAnzahl As Integer) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XDeleteProperty(ByVal display As IntPtr, ByVal fenster As IntPtr, ByVal eigenschaft As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")>
+    Private Shared Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
+    ''' <summary>Names frm the active window on the root window (_NET_ACTIVE_WINDOW, of type WINDOW), as
+    ''' a window manager does; Nothing names none. Xvfb runs no window manager.</summary>
+    Public Shared Sub Aktiviere(ByVal frm As Form)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim atom As IntPtr = XInternAtom(display, "_NET_ACTIVE_WINDOW", False)
+        If frm Is Nothing Then
+            XDeleteProperty(display, XDefaultRootWindow(display), atom)
+        Else
+            XChangeProperty(display, XDefaultRootWindow(display), atom, New IntPtr(33), 32, 0, frm.Handle, 1)
+        End If
+        XCloseDisplay(display)
+    End Sub
+
+    ''' <summary>File > Open Setup of an empty setup file: every option at its standard value.</summary>
+    Public Shared Sub Standardwerte()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Leer.set")
+        File.WriteAllText(strDatei, "")
+        Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Datei(strDatei))
+    End Sub
+
 End Class
