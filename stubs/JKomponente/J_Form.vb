@@ -175,6 +175,12 @@ Namespace JKomponente
             ButtonsAnordnen()
         End Sub
 
+        ''' <summary>Places the buttons again once the form has scaled itself and them to its font.</summary>
+        Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+            MyBase.OnLoad(e)
+            ButtonsAnordnen()
+        End Sub
+
         ''' <summary>F1 opens Hilfedatei (".pdf" when it has no extension) beside the program; on Unix
         ''' through xdg-open, as Mono's Process.Start runs a document instead of opening it.</summary>
         Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
