@@ -21,7 +21,7 @@ Public Class Lizenz
 
     <Fact>
     Public Sub CancelAtStartEndsTheProgram()
-        Dim strOrdner As String = IO.Path.Combine(IO.Path.GetTempPath, "ADCANdb.Lizenz." & Guid.NewGuid.ToString("N"))
+        Dim strOrdner As String = NeuerOrdner() & "/Lizenz"
         Assert.Equal(0, Kindprozess.Starte(strOrdner, "Abbrechen"))
         ' it ended before any setup was read or written
         Assert.False(IO.File.Exists(IO.Path.Combine(strOrdner, "init.set")))
