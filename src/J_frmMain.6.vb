@@ -583,11 +583,6 @@ Partial Public Class J_frmMain
 #Region "Menu Neue Datei wird aktive"
     Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
         If MsgBox("Do you want to delete all settings?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            ' Back to the top level first: Mono's grid hangs when the rows that it shows lose
-            ' their parent rows.
-            dgCANdb.NavigateBack()
-            dgCANdb.NavigateBack()
-            dgCANdb.NavigateBack()
             ' Runs Count times and always deletes the first row.
             For i As Long = 1 To myDataSet.Tables("CANdb").Rows.Count
                 myDataSet.Tables("CANdb").Rows(0).Delete()

@@ -16,6 +16,7 @@ Public Class datagrid_custom
     Private Shared ReadOnly fiRelationen As Reflection.FieldInfo = GetType(DataGridTableStyle).GetField("table_relations", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
     Private Shared ReadOnly typVerwandt As Type = GetType(CurrencyManager).Assembly.GetType("System.Windows.Forms.RelatedCurrencyManager")
     Private Shared ReadOnly fiEltern As Reflection.FieldInfo = If(typVerwandt Is Nothing, Nothing, typVerwandt.GetField("parent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance))
+    Private Shared ReadOnly fiStapel As Reflection.FieldInfo = GetType(DataGrid).GetField("data_source_stack", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
     Private ReadOnly gesichert As New HashSet(Of BindingManagerBase)
     Private blnGemeldet As Boolean
 
@@ -133,8 +134,22 @@ Public Class datagrid_custom
         Next
     End Sub
 
-    ''' <summary>Gives the table style of the shown table its relation links.</summary>
+    ''' <summary>Whether a row above the shown level (a parent row on Mono's stack) was deleted.</summary>
+    Private Function ElternGeloescht() As Boolean
+        Return fiStapel IsNot Nothing AndAlso CType(fiStapel.GetValue(Me), Stack).Cast(Of Object).Any(Function(eltern) (CType(eltern.GetType.GetField("view").GetValue(eltern), Data.DataRowView).Row.RowState And (Data.DataRowState.Detached Or Data.DataRowState.Deleted)) <> 0)
+    End Function
+
+    ''' <summary>Gives the table style of the shown table its relation links. Mono paints the parent
+    ''' rows from their rows and throws, and the window stops, when one of them was deleted (Open
+    ''' Setup, Update from CANdb): the grid first goes back above the deleted rows, and reads the list
+    ''' that it shows there again (Mono's list still holds the deleted row).</summary>
     Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
+        If ElternGeloescht() Then
+            Do
+                NavigateBack()
+            Loop While ElternGeloescht()
+            If typVerwandt.IsInstanceOfType(ListManager) Then CType([Delegate].CreateDelegate(GetType(EventHandler), ListManager, "parent_PositionChanged"), EventHandler)(Me, EventArgs.Empty)
+        End If
         If fiRelationen IsNot Nothing AndAlso ListManager IsNot Nothing Then
             Dim style As DataGridTableStyle = TableStyles(CType(ListManager.List, System.ComponentModel.ITypedList).GetListName(Nothing))
             If style IsNot Nothing AndAlso CType(fiRelationen.GetValue(style), ArrayList).Count = 0 Then

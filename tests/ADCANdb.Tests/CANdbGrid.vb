@@ -61,6 +61,22 @@ Public Class CANdbGrid
     End Sub
 
     <Fact>
+    Public Sub OpenSetupWhileTheGridShowsAUnitsMessagesKeepsTheProgramWorking()
+        Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")
+        NeuMitMotor()
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
+        Tue(Sub()
+                Oeffne(0, "CANdbToUnit")
+                Oeffne(1, "UnitToMessage")
+            End Sub)
+        Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Datei(strDatei))
+        Tue(Sub() frmMain.dgCANdb.Refresh())
+        Assert.Equal("Engine Gateway", Namen(frmMain.tUnit, "Unitname"))
+        Assert.Equal(7, Zeilen(frmMain.tSignal, "").Length)
+        Assert.Equal("CANdb", Lies(Function() frmMain.dgCANdb.DataMember))
+    End Sub
+
+    <Fact>
     Public Sub LinkToSimilarCANdbKeepsTheSelectionsOfEqualNames()
         NeuMitMotor()
         Tue(Sub() frmMain.mnuAlleAktivieren.PerformClick())
