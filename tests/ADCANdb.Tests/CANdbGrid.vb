@@ -66,6 +66,8 @@ Public Class CANdbGrid
         NeuMitMotor()
         Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(strDatei))
         Tue(Sub()
+                ' the grid is shown, so that it paints
+                If Not frmMain.mnuCANdb.Checked Then frmMain.mnuCANdb.PerformClick()
                 Oeffne(0, "CANdbToUnit")
                 Oeffne(1, "UnitToMessage")
             End Sub)
