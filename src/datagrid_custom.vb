@@ -134,6 +134,20 @@ Public Class datagrid_custom
         Next
     End Sub
 
+    ''' <summary>Mono's list manager passes a changed value of a row on to the grid only while the row
+    ''' is edited; the grid repaints on every changed row of its list, as .NET's does (the bus
+    ''' monitor's values).</summary>
+    Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+        MyBase.OnDataSourceChanged(e)
+        If ListManager Is Nothing Then Exit Sub
+        RemoveHandler ListManager.ListChanged, AddressOf ListeGeaendert
+        AddHandler ListManager.ListChanged, AddressOf ListeGeaendert
+    End Sub
+
+    Private Sub ListeGeaendert(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs)
+        If e.ListChangedType = System.ComponentModel.ListChangedType.ItemChanged Then Invalidate()
+    End Sub
+
     ''' <summary>Whether a row above the shown level (a parent row on Mono's stack) was deleted.</summary>
     Private Function ElternGeloescht() As Boolean
         Return fiStapel IsNot Nothing AndAlso CType(fiStapel.GetValue(Me), Stack).Cast(Of Object).Any(Function(eltern) (CType(eltern.GetType.GetField("view").GetValue(eltern), Data.DataRowView).Row.RowState And (Data.DataRowState.Detached Or Data.DataRowState.Deleted)) <> 0)

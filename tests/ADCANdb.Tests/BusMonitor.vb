@@ -74,6 +74,34 @@ Public Class BusMonitor
         Assert.True(Aus())
     End Sub
 
+    ''' <summary>The pixels that the screen shows in the Wert cell of a selected signal.</summary>
+    Private Shared Function WertAufDemSchirm(ByVal strName As String) As Integer()
+        Return Lies(Function()
+                        Dim grid As DataGrid = frmMain.dgSelection
+                        Dim zelle As Rectangle = grid.RectangleToScreen(grid.GetCellBounds(frmMain.tSelection.Rows.IndexOf(Signal(strName)), frmMain.ts5.GridColumnStyles.IndexOf(frmMain.ts5.GridColumnStyles("Wert"))))
+                        Using bild As New Bitmap(zelle.Width, zelle.Height), g As Graphics = Graphics.FromImage(bild)
+                            g.CopyFromScreen(zelle.Location, Point.Empty, zelle.Size)
+                            Return Enumerable.Range(0, bild.Width * bild.Height).Select(Function(i) bild.GetPixel(i Mod bild.Width, i \ bild.Width).ToArgb).ToArray
+                        End Using
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub ANewValueIsShownOnTheScreen()
+        Einrichten()
+        Tue(Sub() frmMain.mnuOnline.PerformClick(), Ja)
+        Try
+            WarteAufTakt()
+            Dim vorher() As Integer = WertAufDemSchirm("EngSpeed")
+            Dim intSpeed As Integer = CInt(Signal("EngSpeed")("SignalId"))
+            Tue(Sub() frmOnlineModus.ADwinSystem1.Datas(198).Values = {intSpeed, 1500})
+            WarteAufTakt()
+            Assert.NotEqual(vorher, WertAufDemSchirm("EngSpeed"))
+        Finally
+            Tue(Sub() frmMain.mnuOnline.PerformClick())
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WithoutSelectedSignalsTheMonitorStaysOff()
         Einrichten()
