@@ -17,6 +17,7 @@ Public Class datagrid_custom
     Private Shared ReadOnly typVerwandt As Type = GetType(CurrencyManager).Assembly.GetType("System.Windows.Forms.RelatedCurrencyManager")
     Private Shared ReadOnly fiEltern As Reflection.FieldInfo = If(typVerwandt Is Nothing, Nothing, typVerwandt.GetField("parent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance))
     Private Shared ReadOnly fiStapel As Reflection.FieldInfo = GetType(DataGrid).GetField("data_source_stack", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+    Private Shared ReadOnly miEditEnde As Reflection.MethodInfo = GetType(DataGrid).GetMethod("EndEdit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, Type.EmptyTypes, Nothing)
     Private ReadOnly gesichert As New HashSet(Of BindingManagerBase)
     Private blnGemeldet As Boolean
 
@@ -58,6 +59,8 @@ Public Class datagrid_custom
     Public Shadows Sub NavigateBack()
         Dim strVorher As String = Vorher(False)
         Try
+            ' .NET's NavigateBack ends the current cell's edit first; Mono's returns at the top level without it.
+            If fiStapel IsNot Nothing AndAlso CType(fiStapel.GetValue(Me), Stack).Count = 0 Then miEditEnde.Invoke(Me, Nothing)
             MyBase.NavigateBack()
         Finally
             Nachher(strVorher)

@@ -145,6 +145,25 @@ Public Class CANdbGrid
     End Sub
 
     <Fact>
+    Public Sub ATickAtTheTopLevelIsTakenWhenTheMouseLeavesTheGrid()
+        NeuMitMotor()
+        Tue(Sub()
+                Oeffne(0, "CANdbToUnit")
+                Oeffne(1, "UnitToMessage")
+                Oeffne(0, "MessageToSignal")
+                Waehle(1)
+                frmMain.dgCANdb.NavigateBack()
+                Waehle(0)
+                frmMain.dgCANdb.NavigateBack()
+                Waehle(1)
+                frmMain.dgCANdb.NavigateBack()
+                Waehle(0)
+            End Sub)
+        Assert.Equal("Voltage", Namen(frmMain.tSelection, "SignalName"))
+        Assert.True(Lies(Function() frmMain.mnuErstellen.Enabled))
+    End Sub
+
+    <Fact>
     Public Sub WithSimulinkAMessagesCheckBoxSelectsItsSignals()
         NeuMitMotor()
         Dim strSystem As String = Lies(Function() frmADwin.jcmbADwinSystem.Text)
