@@ -247,6 +247,8 @@ Module DateiLesen
                 GoTo NutzdatenEND
             End If
         End While
+        ' Past the last line the text is empty, as at a blank line.
+        If arlBuffer.Count <= StartLinie Then GoTo NutzdatenEND
 
         bestanz = InStr(2, CStr(arlBuffer.Item(CInt(StartLinie))), " ")
         strTemp = Mid(CStr(arlBuffer.Item(CInt(StartLinie))), CInt(bestanz + 1))

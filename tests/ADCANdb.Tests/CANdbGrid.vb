@@ -34,6 +34,14 @@ Public Class CANdbGrid
     End Function
 
     <Fact>
+    Public Sub ACANdbWhoseLastLineIsASignalOpensWithItsSignals()
+        Neu()
+        Tue(Sub() frmMain.mnuCANdbLaden.PerformClick(), Datei(Daten("Gier.dbc")))
+        Assert.Equal("YawRate", Namen(frmMain.tMessage, "MessageName"))
+        Assert.Equal("Yaw/0/16/Intel/DST_Signed/0.005/0/deg/s", Beschreibung(Signal("Yaw")))
+    End Sub
+
+    <Fact>
     Public Sub ASecondFileAddsACANdbAndTheSameFileNothing()
         NeuMitMotor()
         Tue(Sub() frmMain.mnuCANdbLaden.PerformClick(), Datei(Daten("Motor2.dbc")))
