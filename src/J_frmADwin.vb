@@ -18,6 +18,10 @@ Public Class J_frmADwin
         J_rtbMessageboxUebergeben.CheckedChanged, J_rtbMessageboxFest.CheckedChanged, J_rtnMessageboxDynamisch.CheckedChanged, _
         J_chbMitKanalunterscheidung.CheckedChanged, J_trbKanalunterscheidungName.CheckedChanged, J_TbxName.TextChanged, _
         J_chbOhneUnit.CheckedChanged, J_ChbDatenglobal.CheckedChanged
+        ' Dynamic message boxes come with the msgadmin process, which is written from the global data:
+        ' Global data stays ticked while they are chosen.
+        J_ChbDatenglobal.Enabled = Not J_rtnMessageboxDynamisch.Checked
+        If J_rtnMessageboxDynamisch.Checked Then J_ChbDatenglobal.Checked = True
         If Visible Then BeispielErstellen()
     End Sub
 

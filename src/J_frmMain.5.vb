@@ -1905,8 +1905,8 @@ Partial Public Class J_frmMain
                     FunktionsOutPdm = New System.IO.StreamWriter(AdbasicProgrammPath, False, System.Text.Encoding.Default)
                     ' Index 1 is the Process_Number line. It is overwritten only after the
                     ' msgadmin file has been written, so that file keeps process 1 (or the online
-                    ' number) and the work file gets 2. AdbasicIncCode is filled only with global
-                    ' data or online mode, and this line needs at least two entries.
+                    ' number) and the work file gets 2. AdbasicIncCode is filled with global data
+                    ' or in online mode; the options dialog keeps Global data ticked with dynamic boxes.
                     AdbasicIncCode(1) = "' Process_Number = 2"
                     For Each Codezeile As String In AdbasicIncCode
                         ' Only the header is copied. At the header end, the body is replaced by

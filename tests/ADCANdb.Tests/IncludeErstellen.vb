@@ -161,6 +161,26 @@ Public Class IncludeErstellen
     End Sub
 
     <Fact>
+    Public Sub DynamicBoxesChosenInTheDialogKeepGlobalData()
+        Optionen("ADwinPro")
+        Dim zustand As New List(Of String)
+        Tue(Sub() frmMain.mnuADwinSystem.PerformClick(),
+            Sub(frm)
+                frmADwin.J_rtnMessageboxDynamisch.PerformClick()
+                zustand.Add(frmADwin.J_ChbDatenglobal.Checked & " " & frmADwin.J_ChbDatenglobal.Enabled)
+                frmADwin.J_rtbMessageboxFest.PerformClick()
+                zustand.Add(frmADwin.J_ChbDatenglobal.Checked & " " & frmADwin.J_ChbDatenglobal.Enabled)
+                frmADwin.J_rtnMessageboxDynamisch.PerformClick()
+                Knopf(frm, "btnOK")
+            End Sub)
+        Assert.Equal({"True False", "True True"}, zustand)
+        Dim strOrdner As String = Erstelle("Motor11.dbc")
+        Assert.Equal("Motor.DEF Motor.abp Motor.inc Motor.set Motor_msgadmin.bas Motor_work.bas", Dateien(strOrdner))
+        Assert.Contains("' Process_Number = 2", Zeilen(strOrdner, "Motor_work.bas"))
+        Assert.False(Lies(Fortschritt))
+    End Sub
+
+    <Fact>
     Public Sub SharedRoutinesTakeTheChannelSuffix()
         Optionen("ADwinPro", Sub()
                                  frmADwin.J_rtbMessageboxFest.Checked = True
