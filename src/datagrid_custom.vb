@@ -5,9 +5,10 @@ Imports System.Windows.Forms
 ''' on: it shows no relation links in a table style that has its own columns, it navigates into the
 ''' current row instead of the row it is told, it throws when it navigates into a table that has a
 ''' table style (it lays out the new table before it has made its rows), it never raises Navigate,
-''' and its list managers throw when a row above a navigated level changes. The members after
-''' PreProcessMessage do them there; on .NET the fields are not found, and the grid's own Navigate
-''' is passed on.
+''' its list managers throw when a row above a navigated level changes, it paints parent rows that
+''' were deleted, it repaints a changed row only while it is edited, and at the top level its
+''' NavigateBack ends no edit. The members after PreProcessMessage do them there; on .NET the fields
+''' are not found, and the grid's own Navigate is passed on.
 ''' </summary>
 Public Class datagrid_custom
     Inherits DataGrid
