@@ -6,9 +6,10 @@ Imports System.Windows.Forms
 ''' current row instead of the row it is told, it throws when it navigates into a table that has a
 ''' table style (it lays out the new table before it has made its rows), it never raises Navigate,
 ''' its list managers throw when a row above a navigated level changes, it paints parent rows that
-''' were deleted, it repaints a changed row only while it is edited, and at the top level its
-''' NavigateBack ends no edit. The members after PreProcessMessage do them there; on .NET the fields
-''' are not found, and the grid's own Navigate is passed on.
+''' were deleted, it repaints a changed row only while it is edited, at the top level its
+''' NavigateBack ends no edit, and a click in the row header throws the edit away. The members after
+''' PreProcessMessage do them there; on .NET the fields are not found, and the grid's own Navigate is
+''' passed on.
 ''' </summary>
 Public Class datagrid_custom
     Inherits DataGrid
@@ -69,7 +70,7 @@ Public Class datagrid_custom
     End Sub
 
     ''' <summary>A click on a relation link (in an expanded row) navigates forward into that row, and
-    ''' on the back button back.</summary>
+    ''' on the back button back; one in the row header ends the current cell's edit first.</summary>
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         Dim strVorher As String = Vorher(True)
         Try
@@ -77,6 +78,8 @@ Public Class datagrid_custom
             If treffer.Type = HitTestType.Cell AndAlso treffer.Row >= 0 AndAlso treffer.Row < ListManager.Count AndAlso IsExpanded(treffer.Row) Then
                 Zeile(treffer.Row)
             End If
+            ' .NET's grid ends the edit there; Mono's throws it away.
+            If fiStapel IsNot Nothing AndAlso treffer.Type = HitTestType.RowHeader Then miEditEnde.Invoke(Me, Nothing)
             MyBase.OnMouseDown(e)
         Finally
             Nachher(strVorher)
