@@ -308,7 +308,6 @@ Partial Class J_frmOnlinemodus
         '
         'J_CmbProzessor_BM
         '
-        Me.J_CmbProzessor_BM.ItemHeight = 13
         Me.J_CmbProzessor_BM.Items.AddRange(New Object() {"T9", "T10", "T11", "T12"})
         Me.J_CmbProzessor_BM.Location = New System.Drawing.Point(112, 51)
         Me.J_CmbProzessor_BM.Name = "J_CmbProzessor_BM"
