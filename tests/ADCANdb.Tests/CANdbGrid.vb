@@ -180,8 +180,7 @@ Public Class CANdbGrid
                 Klicke(frmMain.dgCANdb, 0, 0)
                 Klicke(frmMain.dgCANdb, 0, 0)
                 Dim zelle As Rectangle = frmMain.dgCANdb.GetCellBounds(0, 0)
-                Dim e As New MouseEventArgs(MouseButtons.Left, 1, zelle.X - frmMain.dgCANdb.RowHeaderWidth \ 2, zelle.Y + zelle.Height \ 2, 0)
-                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmMain.dgCANdb, {e})
+                Melde(frmMain.dgCANdb, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, zelle.X - frmMain.dgCANdb.RowHeaderWidth \ 2, zelle.Y + zelle.Height \ 2, 0))
             End Sub)
         Assert.True(Lies(Function() CBool(Zeilen(frmMain.tUnit, "Unitname = 'Engine'").Single()("UnitAktiv"))))
     End Sub

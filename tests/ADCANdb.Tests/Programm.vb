@@ -188,7 +188,7 @@ Public NotInheritable Class Programm
         Melde(grid, "OnMouseLeave", EventArgs.Empty)
     End Sub
 
-    Private Shared Sub Melde(ByVal steuerelement As Control, ByVal strMethode As String, ByVal e As EventArgs)
+    Public Shared Sub Melde(ByVal steuerelement As Control, ByVal strMethode As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(strMethode, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(steuerelement, {e})
     End Sub
 
