@@ -120,9 +120,10 @@ Module DateiLesen
         Dim strId As String
         Dim zwischenspeicher As String
         ' This uses its own start index, so the search does not move aktuellePosition. A missing
-        ' SIG_VALTYPE_ line leaves the type to the +/- sign.
+        ' SIG_VALTYPE_ line leaves the type to the +/- sign. The space after the name keeps
+        ' "Speed" from matching the line of "SpeedFL".
         Dim i As Long = 1
-        strId = "SIG_VALTYPE_ " & message.strId & " " & SignalVariable.SigName
+        strId = "SIG_VALTYPE_ " & message.strId & " " & SignalVariable.SigName & " "
 
         zwischenspeicher = Nutzdaten(strId, i)
         If InStr(zwischenspeicher, ":") <> 0 Then

@@ -61,7 +61,7 @@ Partial Public Class J_frmMain
 
         init()
 
-        ' strSetupDatei is still Nothing here, so it adds nothing to the caption yet.
+        ' strSetupDatei still holds its first value here; the caption is cut before it again below.
         Me.Text = "ADcandb - CANdb configurator for ADwin-Systems         " & Me.Text & strSetupDatei
 
         '------------------------------------------ Open CANdb ------------------------------------------
@@ -220,7 +220,7 @@ Partial Public Class J_frmMain
         'Hinzugefügte Source-codes sind mit * gekennzeichnet !!! 
 
         '* Programmname aus der Titelleiste auslesen
-        Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei))
+        Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strSetupDatei) - 1)
 
         '* Setupdateiname direkt ab Anfang des Programmname einblenden (dazu den übergebenen Dateinamen aus Me.text wieder entfernen)
         '* Format für den Anwender schön vorbereiten !
@@ -537,9 +537,9 @@ Partial Public Class J_frmMain
         Dim r_th As DataRow()
 
         '******************************** Hinzufügen der UnitNamen **********************************************
-        r_th = tUnit.Select("UnitCANdb = " & aktCANdbindex.ToString & " AND Unitname = '" & Replace(strUnitName, "'", "''") & "'")
-        ' The lookup is limited to aktCANdbindex, so the same unit name under two CANdb files
-        ' gives two separate rows.
+        r_th = tUnit.Select("UnitCANdb = " & If(intUnitCANdb <> -1, intUnitCANdb, aktCANdbindex).ToString & " AND Unitname = '" & Replace(strUnitName, "'", "''") & "'")
+        ' The lookup is limited to the given CANdb, else to aktCANdbindex, so the same unit name
+        ' under two CANdb files gives two separate rows.
         If r_th.Length = 1 Then
             aktUnitindex = r_th(0)("UnitId")
             r_th(0)("UnitVorhanden") = True

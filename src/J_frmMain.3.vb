@@ -22,7 +22,7 @@ Partial Public Class J_frmMain
         Dim myDrCANdb() As DataRow
         ' Quotes in the name are doubled because the name is placed inside a DataTable.Select
         ' filter literal. Messages are matched by name within the current unit only.
-        myDrCANdb = tMessage.Select("MessageUnit = " & aktUnitindex.ToString & " AND MessageName = '" & Replace(strMessageName, "'", "''") & "'")
+        myDrCANdb = tMessage.Select("MessageUnit = " & If(intMessageUnit <> -1, intMessageUnit, aktUnitindex).ToString & " AND MessageName = '" & Replace(strMessageName, "'", "''") & "'")
         ' An existing message is updated in place and marked present. aktMessageindex then points
         ' at it, so the following AddSignal calls attach to that message instead of creating a
         ' duplicate.
@@ -32,6 +32,7 @@ Partial Public Class J_frmMain
             myDrCANdb(0).Item("Id") = intId
             myDrCANdb(0).Item("MessageVorhanden") = True
             myDrCANdb(0).Item("ID_Length") = ID_Length
+            myDrCANdb(0).Item("Extendet") = extendet
             Exit Sub
         ElseIf myDrCANdb.Length > 1 Then
             MsgBox("The CANdb is corrupt.", , "Error")
@@ -417,7 +418,7 @@ Partial Public Class J_frmMain
 
         myLong = 0
         If Not (UnitId = -1) Then
-            For Each myRowCANdb2 In tUnit.Rows
+            For Each myRowCANdb2 In tUnit.Select("UnitCANdb = " & CANdbId.ToString)
                 If CType(myRowCANdb2("UnitId"), Integer) = UnitId Then
                     dgCANdb.NavigateTo(myLong, "UnitToMessage")
                 End If
@@ -427,7 +428,7 @@ Partial Public Class J_frmMain
 
         myLong = 0
         If Not (MessageId = -1) Then
-            For Each myRowCANdb3 In tMessage.Rows
+            For Each myRowCANdb3 In tMessage.Select("MessageUnit = " & UnitId.ToString)
                 If CType(myRowCANdb3("MessageId"), Integer) = MessageId Then
                     dgCANdb.NavigateTo(myLong, "MessageToSignal")
                 End If
@@ -443,7 +444,8 @@ Partial Public Class J_frmMain
         If blnHandNavigation Then Exit Sub
 
         ' Forward navigation takes the row from the hit test of the last MouseDown, so that
-        ' handler must run before the grid navigates.
+        ' handler must run before the grid navigates. The unit and message ids come from the row
+        ' navigated from, the current row of its level (the hit row counts within that level).
         If ne.Forward Then
             If dgCANdb.DataMember = "CANdb.CANdbToUnit" Then
                 CANdbId = CType(tCANdb.Rows(myHitTest.Row)("CANdbId"), Integer)
@@ -451,12 +453,12 @@ Partial Public Class J_frmMain
             End If
 
             If dgCANdb.DataMember = "CANdb.CANdbToUnit.UnitToMessage" Then
-                UnitId = CType(tUnit.Rows(myHitTest.Row)("UnitId"), Integer)
+                UnitId = CType(CType(dgCANdb.BindingContext(myDataSet, "CANdb.CANdbToUnit").Current, DataRowView)("UnitId"), Integer)
                 intMessagereihe = myHitTest.Row
             End If
 
             If dgCANdb.DataMember = "CANdb.CANdbToUnit.UnitToMessage.MessageToSignal" Then
-                MessageId = CType(tMessage.Rows(myHitTest.Row)("MessageId"), Integer)
+                MessageId = CType(CType(dgCANdb.BindingContext(myDataSet, "CANdb.CANdbToUnit.UnitToMessage").Current, DataRowView)("MessageId"), Integer)
                 intSignalreihe = myHitTest.Row
             End If
         Else
@@ -535,9 +537,9 @@ Partial Public Class J_frmMain
     Private Sub mnuSetupLaden_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetupLaden.Click
         LadeEinstellungen("", True)
         J_lblSetupPfadMerker.Text = Setup.Dateiname
-        ' Cuts the title at the previous setup suffix before appending the new one, so the title
-        ' holds a single suffix.
-        Text = Mid(Text, 1, InStr(Text, strSetupDatei))
+        ' Removes the previous setup suffix from the title before appending the new one, so the
+        ' title holds a single suffix.
+        Text = Replace(Text, strSetupDatei, "")
         strSetupDatei = "        Setupdatei: " & Setup.Dateiname
         Text = Text & strSetupDatei
     End Sub
@@ -545,7 +547,7 @@ Partial Public Class J_frmMain
     Private Sub MnuSetupSpeichernAls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSetupSpeichernAls.Click
         SpeichereEinstellungen("", True)
         J_lblSetupPfadMerker.Text = Setup.Dateiname
-        Text = Mid(Text, 1, InStr(Text, strSetupDatei))
+        Text = Replace(Text, strSetupDatei, "")
         strSetupDatei = "        Setupdatei: " & Setup.Dateiname
         Text = Text & strSetupDatei
     End Sub
@@ -596,7 +598,7 @@ Partial Public Class J_frmMain
             If Not ladeCANdb(False, CStr(myRowCANdb1("CANdbName")), Not (True)) Then Exit Sub
         Next
 
-        For Each myRowCANdb1 In myDataSet.Tables("CANdb").Rows
+        For Each myRowCANdb1 In myDataSet.Tables("CANdb").Select()
             If Not CBool(myRowCANdb1("CANdbVorhanden")) Then
                 myRowCANdb1.Delete()
             Else

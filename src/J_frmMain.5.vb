@@ -302,6 +302,7 @@ Partial Public Class J_frmMain
                 For Each SelectedPath As DataRow In myDataSet.Tables("CANdb").Rows
                     Try
                         If Not ladeCANdb(False, CStr(SelectedPath("CANdbName")), False) Then
+                            frmProgress.Dispose()
                             Exit Sub
                         End If
                     Catch
@@ -562,7 +563,7 @@ Partial Public Class J_frmMain
                                     FunktioneDesInculdeCodeArrayMessages.Add("'Example code:  '  " & Mid(FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1), 5))
                                     IncludeKopfArray.Add("'" & vbTab & FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1))
                                     If (main.frmADwin.J_rdbcan_noMultible.Checked = True) And blnOnlinemode = False Then
-                                        Unit_MessageCodeArray.Add(strInitEinzug & "INIT_" & strMessagename & "(i,j)")
+                                        Unit_MessageCodeArray.Add(strInitEinzug & "INIT_" & strMessagename & "(" & CopyMsgboxFunctionHeader & ")")
                                     Else
                                         Unit_MessageCodeArray.Add(strInitEinzug & "INIT_" & strMessagename & "(" & Variablen.strmodulecan_noHeader & Variablen.strTrennungmoduleMessageHeader & Variablen.strSendMsgboxHeader & Variablen.strTrennungSendReceive & Variablen.strReceiveMsgboxHeader & ")")
                                     End If
@@ -1150,7 +1151,7 @@ Partial Public Class J_frmMain
 
                                         ' Position 10 skips the nine characters of "Function ", so
                                         ' the example starts at "Read_".
-                                        If Not boolSimulinkCreation Then FunktioneDesInculdeCodeArrayMessages.Add("'Example code:  '  Par_1 = " & Mid(FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1), 10, Len(FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1)) - 16))
+                                        If Not boolSimulinkCreation Then FunktioneDesInculdeCodeArrayMessages.Add("'Example code:  '  Par_1 = " & Mid(FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1), 10, Len(FunktioneDesInculdeCodeArray(FunktioneDesInculdeCodeArray.Count - 1)) - 12 - Len(strRueckgabe)))
                                         'Kopfzeile jeder Funktion
                                         'Code Selbst erzeugen.
                                         If Not boolSimulinkCreation Then
@@ -1808,7 +1809,6 @@ Partial Public Class J_frmMain
 
             'Es wird nur eine inc Datei erzeugt, wenn es keine Simulinkdatei ist.
             If boolSimulinkCreation = False Then
-                Dim FunktionsOutPdm As New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 Dim l As Integer
                 For l = 1 To (IncludeKopfArray.Count - 1)
                     Dim k As Integer
@@ -1819,13 +1819,14 @@ Partial Public Class J_frmMain
                         ' separator lines and index 0 are not compared.
                         If IncludeKopfArray(l).ToString = IncludeKopfArray(k).ToString AndAlso IncludeKopfArray(l).ToString <> "" AndAlso l <> k Then
                             MsgBox("The Selection causes functions with the same name." & vbCrLf & "The creation of the file will be stopped." & vbCrLf & " The first double function is:" & vbCrLf & IncludeKopfArray(l).ToString, MsgBoxStyle.OkOnly, "Bug")
-                            FunktionsOutPdm.Close()
                             ' The progress window closes with the run.
                             frmProgress.Dispose()
                             Exit Sub
                         End If
                     Next
                 Next
+                ' The include is opened only after the check, so a stop leaves an existing file as it was.
+                Dim FunktionsOutPdm As New StreamWriter(strFilename, False, System.Text.Encoding.Default)
                 ' The bare file name: "C:\p\Motor.inc" gives "Motor.inc".
                 CodeLine = Path.GetFileName(strFilename)
 
@@ -1920,12 +1921,12 @@ Partial Public Class J_frmMain
                             ' The example entries are in creation order. Outside example mode, (0)
                             ' is the first message's Init_ call, (1) its Send_ call, and (2) the
                             ' Read_ call of its first active signal, or the next message's Init_
-                            ' if it has none. Fewer than three entries throw here.
+                            ' if it has none. A single message without active signals has no (2).
                             FunktionsOutPdm.WriteLine(FunktioneDesInculdeCodeArrayMessages(0))
                             FunktionsOutPdm.WriteLine("")
                             FunktionsOutPdm.WriteLine("Event:")
                             FunktionsOutPdm.WriteLine(FunktioneDesInculdeCodeArrayMessages(1))
-                            FunktionsOutPdm.WriteLine(FunktioneDesInculdeCodeArrayMessages(2))
+                            If FunktioneDesInculdeCodeArrayMessages.Count > 2 Then FunktionsOutPdm.WriteLine(FunktioneDesInculdeCodeArrayMessages(2))
                             FunktionsOutPdm.WriteLine("")
                             Exit For
                         End If

@@ -66,7 +66,7 @@ Partial Public Class J_frmMain
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold II" Then dinrich = " /SGII "
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro" Then dinrich = " /SP "
                             If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro II" Then dinrich = " /SPII "
-                            aruargument = "/M /LG /" & Prozessor & dinrich & """" & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN1 /PH /PD3000 /V1"
+                            aruargument = "/M /LG /" & Prozessor & dinrich & """" & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN" & main.frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1"
                             ' Process.Start returns without waiting for the compiler, so
                             ' completion is detected by polling for its output files.
                             System.Diagnostics.Process.Start(cmpdirectory, aruargument)
@@ -116,7 +116,7 @@ Partial Public Class J_frmMain
                             End If
                         End If
                         main.frmOnlineModus.ADwinSystem1.Processes.Load(strprocess)
-                        main.frmOnlineModus.ADwinSystem1.Processes(1).Start()
+                        main.frmOnlineModus.ADwinSystem1.Processes(main.frmOnlineModus.J_nmbProzessnummer.IntegerWert).Start()
                         antwort = main.frmOnlineModus.ADwinSystem1.TestCommunication()
                         If antwort = 0 Then
                             ' Live values are written into tSelection, so the selection view is
@@ -139,7 +139,7 @@ Partial Public Class J_frmMain
                         End If
                     End If
                 Else
-                    Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline))
+                    Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline) - 1)
                     mnuDatei.Enabled = True
                     mnuAnsicht.Enabled = True
                     mnuErstellen.Enabled = True
@@ -168,7 +168,7 @@ Partial Public Class J_frmMain
         Dim antwort As ADwin.Driver.CommunicationState = main.frmOnlineModus.ADwinSystem1.TestCommunication()
         If antwort = 0 Then
             If (InStr(Me.Text, strOnline) = 0) Then
-                Me.Text = Me.Text & strOnline & strSetupDatei
+                Me.Text = Me.Text & strOnline
             End If
             ' Polls every second while the link works. On failure it retries every 30 seconds and
             ' removes the online marker from the title until the link returns.
@@ -176,7 +176,7 @@ Partial Public Class J_frmMain
         Else
             tmrOnline.Interval = 30000
             If (InStr(Me.Text, strOnline) <> 0) Then
-                Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline)) & strSetupDatei
+                Me.Text = Mid(Me.Text, 1, InStr(Me.Text, strOnline) - 1)
             End If
             Exit Sub
         End If

@@ -67,7 +67,7 @@ Partial Public Class J_frmMain
         If InStr(strmodulecan_noHeader, "can_no") <> 0 Then
             arlKommentarReceive.Add("''' can_no: number of the CAN channel (1..2)")
         End If
-        If InStr(strSendMsgboxHeader, "receive_msgbox") <> 0 Then
+        If InStr(strReceiveMsgboxHeader, "receive_msgbox") <> 0 Then
             arlKommentarReceive.Add("''' receive_msgbox: number of the message box to receive (1..15) the message " & strMessagename)
         End If
         arlKommentarReceive.Add("'''****************************************************************************")

@@ -30,7 +30,7 @@ Friend Module main
         frmMain.Hilfedatei = "ADcandb_eng"
 
         ' if command line arguments exist
-        If Environment.GetCommandLineArgs.Length >= 3 Then
+        If Environment.GetCommandLineArgs.Length >= 4 Then
             If Environment.GetCommandLineArgs(1) = "GB" Then
                 astrOutput = New ArrayList
                 astrOutput.Clear()

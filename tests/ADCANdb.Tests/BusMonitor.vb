@@ -48,11 +48,11 @@ Public Class BusMonitor
 
     <Fact>
     Public Sub StartShowsTheDevicesValuesAndStopEndsIt()
-        Einrichten()
+        Einrichten(Sub() frmOnlineModus.J_nmbProzessnummer.IntegerWert = 2)
         Tue(Sub() frmMain.mnuOnline.PerformClick(), Ja)
         Assert.True(File.Exists(Path.Combine(Ordner, "Intern.INC")))
-        Assert.True(File.Exists(Path.Combine(Ordner, "Intern_msgadmin.TB1")))
-        Assert.Equal({"Boot 6", "Load " & Ordner.TrimEnd("/"c) & "\Intern_msgadmin.TB1", "Start 1"}, Lies(Function() frmOnlineModus.ADwinSystem1.Protokoll.ToArray))
+        Assert.True(File.Exists(Path.Combine(Ordner, "Intern_msgadmin.TB2")))
+        Assert.Equal({"Boot 6", "Load " & Ordner.TrimEnd("/"c) & "\Intern_msgadmin.TB2", "Start 2"}, Lies(Function() frmOnlineModus.ADwinSystem1.Protokoll.ToArray))
         Assert.True(Lies(Function() frmMain.Text.Contains(strGestartet) AndAlso frmMain.mnuOnline.Text = "Stop bus monitor"))
         Assert.False(Lies(Function() frmMain.mnuDatei.Enabled OrElse frmMain.mnuGruppe.Enabled OrElse frmMain.mnuEinstellungen.Enabled))
         Assert.Equal(50, Lies(Function() frmMain.ts5.GridColumnStyles("Wert").Width))

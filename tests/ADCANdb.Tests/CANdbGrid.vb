@@ -42,6 +42,13 @@ Public Class CANdbGrid
     End Sub
 
     <Fact>
+    Public Sub ASignalTakesTheTypeLineOfItsOwnNameNotOfALongerOne()
+        Neu()
+        Tue(Sub() frmMain.ladeCANdb(False, Daten("Praefix.dbc"), False))
+        Assert.Equal("Yaw/DST_Signed YawFiltered/DST_Float", String.Join(" ", Zeilen(frmMain.tSignal, "").Select(Function(r) r("SignalName") & "/" & r("Typ"))))
+    End Sub
+
+    <Fact>
     Public Sub ASecondFileAddsACANdbAndTheSameFileNothing()
         NeuMitMotor()
         Tue(Sub() frmMain.mnuCANdbLaden.PerformClick(), Datei(Daten("Motor2.dbc")))
@@ -84,6 +91,29 @@ Public Class CANdbGrid
         Assert.Equal("Engine Gateway", Namen(frmMain.tUnit, "Unitname"))
         Assert.Equal(7, Zeilen(frmMain.tSignal, "").Length)
         Assert.Equal("CANdb", Lies(Function() frmMain.dgCANdb.DataMember))
+    End Sub
+
+    <Fact>
+    Public Sub TheViewComesBackToTheMessageOpenedInTheSecondCANdb()
+        Neu()
+        Tue(Sub()
+                frmMain.ladeCANdb(False, Daten("Gier.dbc"), False)
+                frmMain.ladeCANdb(False, Daten("Motor.dbc"), False)
+                If Not frmMain.mnuCANdb.Checked Then frmMain.mnuCANdb.PerformClick()
+                Oeffne(1, "CANdbToUnit")
+                Oeffne(1, "UnitToMessage")
+                Oeffne(0, "MessageToSignal")
+            End Sub)
+        Assert.Equal(Signal("Voltage")("SignalMessage"), Lies(Function() frmMain.MessageId))
+        ' Update from CANdb rebuilds the view
+        Tue(Sub() frmMain.mnuCANdbUpdaten.PerformClick())
+        Assert.Equal("Counter Voltage", Lies(Function() String.Join(" ", CType(frmMain.dgCANdb.BindingContext(frmMain.myDataSet, frmMain.dgCANdb.DataMember), CurrencyManager).List.Cast(Of DataRowView).Select(Function(r) r("SignalName")))))
+        ' back at the top: otherwise Mono's list managers of this level put a row of the next test into edit
+        Tue(Sub()
+                frmMain.dgCANdb.NavigateBack()
+                frmMain.dgCANdb.NavigateBack()
+                frmMain.dgCANdb.NavigateBack()
+            End Sub)
     End Sub
 
     <Fact>

@@ -66,6 +66,35 @@ Public Class Einstellungen
         Assert.Equal(2, Lies(Function() frmADwin.J_nmbKanalnummer.IntegerWert))
     End Sub
 
+    ''' <summary>Each signal by its CANdb, unit and message.</summary>
+    Private Shared Function Signale() As String
+        Return Lies(Function() String.Join(" ", frmMain.tSignal.Select().Select(Function(r) String.Join("/", r.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage").GetParentRow("CANdbToUnit")("CANdbName"), r.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage")("Unitname"), r.GetParentRow("MessageToSignal")("MessageName"), r("SignalName")))))
+    End Function
+
+    ''' <summary>A unit or a message that Update from CANdb adds to the first CANdb, of a name that the
+    ''' second one (loaded later) holds: its rows come after the second one's.</summary>
+    <Theory>
+    <InlineData("BO_ 900 Wheel: 1 ABS")>
+    <InlineData("BO_ 900 YawRate: 2 Engine")>
+    Public Sub OpenSetupKeepsEqualNamesOfTwoCANdbsApart(ByVal strMessage As String)
+        Dim strOrdner As String = NeuerOrdner()
+        Dim strDbc As String = Path.Combine(strOrdner, "Motor.dbc")
+        File.Copy(Daten("Motor.dbc"), strDbc)
+        Neu()
+        Tue(Sub()
+                frmMain.ladeCANdb(False, strDbc, False)
+                frmMain.ladeCANdb(False, Daten("Gier.dbc"), False)
+            End Sub)
+        File.AppendAllText(strDbc, vbLf & strMessage & vbLf & " SG_ Level : 0|8@1+ (1,0) [0|255] """" Gateway" & vbLf)
+        Tue(Sub() frmMain.mnuCANdbUpdaten.PerformClick())
+        Dim strVorher As String = Signale()
+        Assert.Contains("/Level", strVorher)
+        Tue(Sub() frmMain.mnuSetupSpeichernAls.PerformClick(), Datei(Path.Combine(strOrdner, "Motor.set")))
+        Neu()
+        Tue(Sub() frmMain.mnuSetupLaden.PerformClick(), Datei(Path.Combine(strOrdner, "Motor.set")))
+        Assert.Equal(strVorher, Signale())
+    End Sub
+
     <Fact>
     Public Sub SaveSetupWritesTheFileNamedInTheTitle()
         Dim strDatei As String = Path.Combine(NeuerOrdner(), "Motor.set")

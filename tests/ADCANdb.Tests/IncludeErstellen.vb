@@ -127,11 +127,12 @@ Public Class IncludeErstellen
     End Sub
 
     <Theory>
-    <InlineData("Fixed", "SUB Init_all()", "init_can(3,2)", "EN_TRANSMIT(3,2,1,100,0)")>
-    <InlineData("Flexible", "SUB Init_all(module,can_no)", "init_can(module,can_no)", "EN_TRANSMIT(module,can_no,1,100,0)")>
-    <InlineData("Multiple", "SUB Init_all()", "init_can(i,j)", "SUB Get_Engine_EngineData(module,can_no,buffer[])")>
-    Public Sub EachChannelModeAddressesItsChannels(ByVal strKanal As String, ByVal strInit As String, ByVal strAufruf As String, ByVal strZeile As String)
-        Optionen("ADwinPro", Sub()
+    <InlineData("ADwinPro", "Fixed", "SUB Init_all()", "init_can(3,2)", "EN_TRANSMIT(3,2,1,100,0)")>
+    <InlineData("ADwinPro", "Flexible", "SUB Init_all(module,can_no)", "init_can(module,can_no)", "EN_TRANSMIT(module,can_no,1,100,0)")>
+    <InlineData("ADwinPro", "Multiple", "SUB Init_all()", "init_can(i,j)", "SUB Get_Engine_EngineData(module,can_no,buffer[])")>
+    <InlineData("ADwinGold", "Multiple", "SUB Init_all()", "init_can(j)", "INIT_Engine_EngineData(j)")>
+    Public Sub EachChannelModeAddressesItsChannels(ByVal strSystem As String, ByVal strKanal As String, ByVal strInit As String, ByVal strAufruf As String, ByVal strZeile As String)
+        Optionen(strSystem, Sub()
                                  frmADwin.J_rtbMessageboxFest.Checked = True
                                  If strKanal = "Fixed" Then frmADwin.J_rdbcan_noFixed.Checked = True
                                  If strKanal = "Multiple" Then frmADwin.J_rdbcan_noMultible.Checked = True
@@ -241,14 +242,39 @@ Public Class IncludeErstellen
     End Sub
 
     <Fact>
-    Public Sub FunctionsOfTheSameNameStop()
+    Public Sub FunctionsOfTheSameNameStopAndLeaveTheIncludeAsItWas()
         Optionen("ADwinPro", Sub() frmADwin.J_chbOhneUnit.Checked = True)
-        Dim sichtbar As New List(Of Boolean)
-        Dim strOrdner As String = Erstelle("Doppelt.dbc", Stopp(sichtbar))
-        Assert.StartsWith("The Selection causes functions with the same name.", Meldungen.Single)
-        Assert.Contains("Get_Status", Meldungen.Single)
-        Assert.Equal("", File.ReadAllText(Path.Combine(strOrdner, "Motor.inc")))
+        Dim strOrdner As String = NeuerOrdner()
+        File.WriteAllText(Path.Combine(strOrdner, "Motor.inc"), "'the include of an earlier run")
+        Neu()
+        Tue(Sub()
+                frmMain.ladeCANdb(False, Daten("Doppelt.dbc"), False)
+                frmMain.mnuAlleAktivieren.PerformClick()
+            End Sub)
+        Tue(Sub() frmMain.mnuErstellen.PerformClick(), Datei(Path.Combine(strOrdner, "Motor.inc")), Ja, OK)
+        Assert.StartsWith("The Selection causes functions with the same name.", Meldungen.Last)
+        Assert.Contains("Get_Status", Meldungen.Last)
+        Assert.Equal("'the include of an earlier run", File.ReadAllText(Path.Combine(strOrdner, "Motor.inc")))
         Assert.False(File.Exists(Path.Combine(strOrdner, "Motor.set")))
+        Assert.False(Lies(Fortschritt))
+    End Sub
+
+    <Fact>
+    Public Sub DynamicBoxesWithASingleMessageWithoutSignals()
+        Optionen("ADwinPro", Sub()
+                                 frmADwin.J_rtnMessageboxDynamisch.Checked = True
+                                 frmADwin.J_ChbDatenglobal.Checked = True
+                             End Sub)
+        Dim strOrdner As String = NeuerOrdner()
+        File.WriteAllText(Path.Combine(strOrdner, "Ping.dbc"), "BU_: Engine" & vbLf & vbLf & "BO_ 100 Ping: 0 Engine" & vbLf)
+        Neu()
+        ' as batch mode does it
+        Tue(Sub()
+                frmMain.ladeCANdb(False, Path.Combine(strOrdner, "Ping.dbc"), False)
+                frmMain.mnuAlleAktivieren_Click(frmMain.mnuAlleAktivieren, Nothing)
+                frmMain.Quellcode_erstellen(Path.Combine(strOrdner, "Motor.inc"), False, False)
+            End Sub)
+        Assert.Equal({"Init:", "'Example code:  '  Init_Engine_Ping(module,can_no)", "", "Event:", "'Example code:  '  Send_Engine_Ping(module,can_no)", ""}, Zeilen(strOrdner, "Motor_work.bas").SkipWhile(Function(z) z <> "Init:"))
         Assert.False(Lies(Fortschritt))
     End Sub
 
