@@ -251,7 +251,7 @@ Public Class IncludeErstellen
                 frmMain.ladeCANdb(False, Daten("Doppelt.dbc"), False)
                 frmMain.mnuAlleAktivieren.PerformClick()
             End Sub)
-        Tue(Sub() frmMain.mnuErstellen.PerformClick(), Datei(Path.Combine(strOrdner, "Motor.inc")), Ja, OK)
+        Tue(Sub() frmMain.mnuErstellen.PerformClick(), Datei(Path.Combine(strOrdner, "Motor.inc")), OK, OK)
         Assert.StartsWith("The Selection causes functions with the same name.", Meldungen.Last)
         Assert.Contains("Get_Status", Meldungen.Last)
         Assert.Equal("'the include of an earlier run", File.ReadAllText(Path.Combine(strOrdner, "Motor.inc")))
