@@ -441,7 +441,7 @@ Partial Public Class J_frmMain
     End Sub
 
 #Region "Versionsnummer und Lizenzdaten anzeigen"
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         J_InfoBox.ShowDialog(Me)
     End Sub
 #End Region
@@ -528,7 +528,7 @@ Partial Public Class J_frmMain
     End Sub
 
 #Region "CANdb verlinken"
-    Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCANdbLink.Click
+    Private Sub mnuCANdbLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCANdbLink.Click
         Dim CurrentRow, CANdb_row, CANdbUnit_row, UnitMessage_row, MessageSignal_row As DataRow
         ' Relinking works only with exactly one CANdb loaded.
         If myDataSet.Tables("CANdb").Rows.Count <> 1 Then
@@ -581,7 +581,7 @@ Partial Public Class J_frmMain
 #End Region
 
 #Region "Menu Neue Datei wird aktive"
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
+    Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
         If MsgBox("Do you want to delete all settings?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             ' Runs Count times and always deletes the first row.
             For i As Long = 1 To myDataSet.Tables("CANdb").Rows.Count

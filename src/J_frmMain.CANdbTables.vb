@@ -504,7 +504,7 @@ Partial Public Class J_frmMain
         End Try
     End Sub
 
-    Private Sub DataGrid_MouseDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgCANdb.Click
+    Private Sub DataGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgCANdb.Click
         ' For a Simulink target, signals always follow the selection of their message, so a
         ' message is selected or cleared as a whole.
         If (CType(main.frmADwin.jcmbADwinSystem, ComboBox).Text = "Simulink") Then

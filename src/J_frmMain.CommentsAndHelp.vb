@@ -199,7 +199,7 @@ Partial Public Class J_frmMain
     ''' <summary>
     ''' Opens the licence key dialog modally; the main form is blocked until it closes.
     ''' </summary>
-    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuChangeLicense.Click
+    Private Sub mnuChangeLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuChangeLicense.Click
         Dim frmInfo As New frmLicenceKey
         frmInfo.ShowDialog()
     End Sub

@@ -56,7 +56,7 @@ Partial Public Class J_frmMain
     ''' Builds the tables, relations and grid styles, then restores the last session from the setup
     ''' file. The steps depend on each other in this order.
     ''' </summary>
-    Private Sub BUBU_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub J_frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim PrimaryKeys(1) As DataColumn
 
         init()
@@ -245,7 +245,7 @@ Partial Public Class J_frmMain
         UpdateSelection()
     End Sub
 
-    Private Sub BUBU_NachLade(ByVal Verwaltung As JKomponente.J_Verwaltung)
+    Private Sub J_frmMain_NachLade(ByVal Verwaltung As JKomponente.J_Verwaltung)
         Dim intZeileCANdb, intZeileUnit, intZeileMessage, intZeileSignal, _
         intCANdbAnzahl, intUnitAnzahl, intMessageAnzahl, intSignalAnzahl, _
         intCANdbId, intUnitCANdb, intUnitId, intMessageId, intMessageUnit, intDLC, _
@@ -325,7 +325,7 @@ Partial Public Class J_frmMain
             Verwaltung.LeseWertAus("Message_DLC" & intZeileMessage.ToString, intDLC, False)
             Verwaltung.LeseWertAus("Message_Id" & intZeileMessage.ToString, strId, False)
             ' These three keys carry no "Message_" prefix. They must stay identical to the writer
-            ' in BUBU_VorSpeichere.
+            ' in J_frmMain_VorSpeichere.
             Verwaltung.LeseWertAus("Konsistent" & intZeileMessage.ToString, blnKonsistent, False)
             Verwaltung.LeseWertAus("ID_Length" & intZeileMessage.ToString, strId_Length, False)
             Verwaltung.LeseWertAus("Extendet" & intZeileMessage.ToString, blnExtendet, False)
@@ -380,10 +380,10 @@ Partial Public Class J_frmMain
 
     ''' <summary>
     ''' Writes each table as numbered keys plus a row count. These key names are the setup file
-    ''' format, and BUBU_NachLade must use exactly the same spelling, so renaming one here makes
+    ''' format, and J_frmMain_NachLade must use exactly the same spelling, so renaming one here makes
     ''' older setup files lose that value.
     ''' </summary>
-    Private Sub BUBU_VorSpeichere(ByVal Verwaltung As JKomponente.J_Verwaltung)
+    Private Sub J_frmMain_VorSpeichere(ByVal Verwaltung As JKomponente.J_Verwaltung)
         Dim intZeile As Integer
         Dim rCANdb As DataRow
         Dim rUnit As DataRow

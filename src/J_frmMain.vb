@@ -12,8 +12,8 @@ Partial Public Class J_frmMain
     ''' </summary>
     Public Sub New()
         InitializeComponent()
-        AddHandler NachLade, AddressOf BUBU_NachLade
-        AddHandler VorSpeichere, AddressOf BUBU_VorSpeichere
+        AddHandler NachLade, AddressOf J_frmMain_NachLade
+        AddHandler VorSpeichere, AddressOf J_frmMain_VorSpeichere
         AddHandler Closing, AddressOf J_frmMain_Closing
         AddHandler Resize, AddressOf J_frmMain_Resize
     End Sub
