@@ -103,7 +103,7 @@ Partial Public Class J_frmMain
                         ' is hidden again.
                         If antwort <> 0 Then
                             MsgBox("The connection to the ADwin system could not be established. The bus monitor will not be activated.",, "Error")
-                            ts5.GridColumnStyles("Wert").Width = 0
+                            tsSelection.GridColumnStyles("Wert").Width = 0
                             Exit Sub
                         End If
                         ' P12 skips this check. For others, the free memory reported for area 1
@@ -111,7 +111,7 @@ Partial Public Class J_frmMain
                         If Prozessor <> "P12" Then 'Mindestens eine bestimmte Anzahl an leeren Speicherzellen verfügbar sein
                             If main.frmOnlineModus.ADwinSystem1.GetFreeMemory(1) < filerprocess.Length Then
                                 MsgBox("There are to many signals for the memory of the ADwin system. The bus monitor will not be activated.",, "Error")
-                                ts5.GridColumnStyles("Wert").Width = 0
+                                tsSelection.GridColumnStyles("Wert").Width = 0
                                 Exit Sub
                             End If
                         End If
@@ -132,10 +132,10 @@ Partial Public Class J_frmMain
                             mnuGruppe.Enabled = False
                             mnuOnline.Text = "Stop bus monitor"
                             tmrOnline.Enabled = True
-                            ts5.GridColumnStyles("Wert").Width = 50
+                            tsSelection.GridColumnStyles("Wert").Width = 50
                         Else
                             MsgBox("The connection to the ADwin system could not be established.",, "Error")
-                            ts5.GridColumnStyles("Wert").Width = 0
+                            tsSelection.GridColumnStyles("Wert").Width = 0
                         End If
                     End If
                 Else
@@ -147,7 +147,7 @@ Partial Public Class J_frmMain
                     mnuGruppe.Enabled = True
                     mnuOnline.Text = "Start bus monitor"
                     tmrOnline.Enabled = False
-                    ts5.GridColumnStyles("Wert").Width = 0
+                    tsSelection.GridColumnStyles("Wert").Width = 0
                 End If
             Else
                 MsgBox("The bus monitor is not activated." & vbCrLf & vbCrLf & "The function will be stopped.",, "Error")

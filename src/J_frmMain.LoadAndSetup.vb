@@ -81,76 +81,76 @@ Partial Public Class J_frmMain
         myDataSet = New DataSet("myDataSet")
         mySelection = New DataSet("mySelection")
 
-        AddColumn(tCANdb, ts1, "CANdbId", True, Konstanten.Spaltentyp._Integer, False, 50, "CANdbId")
-        AddColumn(tCANdb, ts1, "CANdbAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "CANdbAktiv")
-        AddColumn(tCANdb, ts1, "Dummy", False, Konstanten.Spaltentyp._String, True, 0, "")
-        AddColumn(tCANdb, ts1, "CANdbName", False, Konstanten.Spaltentyp._String, True, 500, "CANdb name")
-        AddColumn(tCANdb, ts1, "CANdbVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "CANdbVorhanden")
+        AddColumn(tCANdb, tsCANdb, "CANdbId", True, Konstanten.Spaltentyp._Integer, False, 50, "CANdbId")
+        AddColumn(tCANdb, tsCANdb, "CANdbAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "CANdbAktiv")
+        AddColumn(tCANdb, tsCANdb, "Dummy", False, Konstanten.Spaltentyp._String, True, 0, "")
+        AddColumn(tCANdb, tsCANdb, "CANdbName", False, Konstanten.Spaltentyp._String, True, 500, "CANdb name")
+        AddColumn(tCANdb, tsCANdb, "CANdbVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "CANdbVorhanden")
 
         tCANdb.Columns("CANdbName").Unique = True
         PrimaryKeys(1) = tCANdb.Columns("CANdbName")
         tCANdb.PrimaryKey = PrimaryKeys
 
-        AddColumn(tUnit, ts2, "UnitId", True, Konstanten.Spaltentyp._Integer, False, 50, "UnitId")
-        AddColumn(tUnit, ts2, "UnitCANdb", False, Konstanten.Spaltentyp._Integer, False, 50, "UnitCANdb")
-        AddColumn(tUnit, ts2, "UnitAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "UnitAktiv")
-        AddColumn(tUnit, ts2, "Dummy", False, Konstanten.Spaltentyp._String, True, 0, "")
-        AddColumn(tUnit, ts2, "Unitname", False, Konstanten.Spaltentyp._String, True, 200, "Unit name")
-        AddColumn(tUnit, ts2, "UnitVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "UnitVorhanden")
+        AddColumn(tUnit, tsUnit, "UnitId", True, Konstanten.Spaltentyp._Integer, False, 50, "UnitId")
+        AddColumn(tUnit, tsUnit, "UnitCANdb", False, Konstanten.Spaltentyp._Integer, False, 50, "UnitCANdb")
+        AddColumn(tUnit, tsUnit, "UnitAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "UnitAktiv")
+        AddColumn(tUnit, tsUnit, "Dummy", False, Konstanten.Spaltentyp._String, True, 0, "")
+        AddColumn(tUnit, tsUnit, "Unitname", False, Konstanten.Spaltentyp._String, True, 200, "Unit name")
+        AddColumn(tUnit, tsUnit, "UnitVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "UnitVorhanden")
 
-        AddColumn(tMessage, ts3, "MessageAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "MessageAktiv")
-        AddColumn(tMessage, ts3, "MessageVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "MessageVorhanden")
-        AddColumn(tMessage, ts3, "Extendet", False, Konstanten.Spaltentyp._Boolean, False, 100, "Extendet")
-        AddColumn(tMessage, ts3, "Konsistent", False, Konstanten.Spaltentyp._Boolean, True, 60, "Consistent")
-        AddColumn(tMessage, ts3, "MessageId", True, Konstanten.Spaltentyp._Integer, False, 50, "MessageId")
-        AddColumn(tMessage, ts3, "MessageUnit", False, Konstanten.Spaltentyp._Integer, False, 50, "MessageUnit")
-        AddColumn(tMessage, ts3, "MessageName", False, Konstanten.Spaltentyp._String, True, 200, "Message name")
-        AddColumn(tMessage, ts3, "DLC", False, Konstanten.Spaltentyp._Integer, True, 50, "DLC")
-        AddColumn(tMessage, ts3, "ID", False, Konstanten.Spaltentyp._String, True, 50, "ID")
-        AddColumn(tMessage, ts3, "ID_Length", False, Konstanten.Spaltentyp._String, True, 100, "ID length")
+        AddColumn(tMessage, tsMessage, "MessageAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "MessageAktiv")
+        AddColumn(tMessage, tsMessage, "MessageVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "MessageVorhanden")
+        AddColumn(tMessage, tsMessage, "Extendet", False, Konstanten.Spaltentyp._Boolean, False, 100, "Extendet")
+        AddColumn(tMessage, tsMessage, "Konsistent", False, Konstanten.Spaltentyp._Boolean, True, 60, "Consistent")
+        AddColumn(tMessage, tsMessage, "MessageId", True, Konstanten.Spaltentyp._Integer, False, 50, "MessageId")
+        AddColumn(tMessage, tsMessage, "MessageUnit", False, Konstanten.Spaltentyp._Integer, False, 50, "MessageUnit")
+        AddColumn(tMessage, tsMessage, "MessageName", False, Konstanten.Spaltentyp._String, True, 200, "Message name")
+        AddColumn(tMessage, tsMessage, "DLC", False, Konstanten.Spaltentyp._Integer, True, 50, "DLC")
+        AddColumn(tMessage, tsMessage, "ID", False, Konstanten.Spaltentyp._String, True, 50, "ID")
+        AddColumn(tMessage, tsMessage, "ID_Length", False, Konstanten.Spaltentyp._String, True, 100, "ID length")
 
-        AddColumn(tSignal, ts4, "SignalAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "SignalAktiv")
-        AddColumn(tSignal, ts4, "SignalVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalVorhanden")
-        AddColumn(tSignal, ts4, "internFormat", False, Konstanten.Spaltentyp._Boolean, False, 50, "internFormat")
-        AddColumn(tSignal, ts4, "Float", False, Konstanten.Spaltentyp._Boolean, True, 51, "Float")
-        AddColumn(tSignal, ts4, "ModeAnhaengig", False, Konstanten.Spaltentyp._Boolean, False, 50, "ModeAnhaengig")
-        AddColumn(tSignal, ts4, "SignalId", True, Konstanten.Spaltentyp._Integer, False, 50, "SignalId")
-        AddColumn(tSignal, ts4, "SignalMessage", False, Konstanten.Spaltentyp._Integer, False, 50, "SignalMessage")
-        AddColumn(tSignal, ts4, "SignalName", False, Konstanten.Spaltentyp._String, True, 200, "Signal name")
-        AddColumn(tSignal, ts4, "StartBit", False, Konstanten.Spaltentyp._Integer, True, 50, "StartBit")
-        AddColumn(tSignal, ts4, "Length", False, Konstanten.Spaltentyp._Integer, True, 50, "Length")
-        AddColumn(tSignal, ts4, "Format", False, Konstanten.Spaltentyp._String, True, 100, "Format")
-        AddColumn(tSignal, ts4, "Typ", False, Konstanten.Spaltentyp._String, True, 100, "Typ")
-        AddColumn(tSignal, ts4, "internTyp", False, Konstanten.Spaltentyp._Integer, False, 50, "internTyp")
-        AddColumn(tSignal, ts4, "Multiplier", False, Konstanten.Spaltentyp._Single, True, 50, "Multiplier")
-        AddColumn(tSignal, ts4, "Offset", False, Konstanten.Spaltentyp._Single, True, 50, "Offset")
-        AddColumn(tSignal, ts4, "Physical unit", False, Konstanten.Spaltentyp._String, True, 100, "Physical unit")
-        AddColumn(tSignal, ts4, "Mode", False, Konstanten.Spaltentyp._Integer, False, 50, "Mode")
-        AddColumn(tSignal, ts4, "Message", False, Konstanten.Spaltentyp._String, True, 0, "Message")
-        AddColumn(tSignal, ts4, "Unit", False, Konstanten.Spaltentyp._String, True, 0, "Unit")
-        AddColumn(tSignal, ts4, "CANdb", False, Konstanten.Spaltentyp._String, True, 0, "CANdb")
+        AddColumn(tSignal, tsSignal, "SignalAktiv", False, Konstanten.Spaltentyp._Boolean, True, 50, "SignalAktiv")
+        AddColumn(tSignal, tsSignal, "SignalVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalVorhanden")
+        AddColumn(tSignal, tsSignal, "internFormat", False, Konstanten.Spaltentyp._Boolean, False, 50, "internFormat")
+        AddColumn(tSignal, tsSignal, "Float", False, Konstanten.Spaltentyp._Boolean, True, 51, "Float")
+        AddColumn(tSignal, tsSignal, "ModeAnhaengig", False, Konstanten.Spaltentyp._Boolean, False, 50, "ModeAnhaengig")
+        AddColumn(tSignal, tsSignal, "SignalId", True, Konstanten.Spaltentyp._Integer, False, 50, "SignalId")
+        AddColumn(tSignal, tsSignal, "SignalMessage", False, Konstanten.Spaltentyp._Integer, False, 50, "SignalMessage")
+        AddColumn(tSignal, tsSignal, "SignalName", False, Konstanten.Spaltentyp._String, True, 200, "Signal name")
+        AddColumn(tSignal, tsSignal, "StartBit", False, Konstanten.Spaltentyp._Integer, True, 50, "StartBit")
+        AddColumn(tSignal, tsSignal, "Length", False, Konstanten.Spaltentyp._Integer, True, 50, "Length")
+        AddColumn(tSignal, tsSignal, "Format", False, Konstanten.Spaltentyp._String, True, 100, "Format")
+        AddColumn(tSignal, tsSignal, "Typ", False, Konstanten.Spaltentyp._String, True, 100, "Typ")
+        AddColumn(tSignal, tsSignal, "internTyp", False, Konstanten.Spaltentyp._Integer, False, 50, "internTyp")
+        AddColumn(tSignal, tsSignal, "Multiplier", False, Konstanten.Spaltentyp._Single, True, 50, "Multiplier")
+        AddColumn(tSignal, tsSignal, "Offset", False, Konstanten.Spaltentyp._Single, True, 50, "Offset")
+        AddColumn(tSignal, tsSignal, "Physical unit", False, Konstanten.Spaltentyp._String, True, 100, "Physical unit")
+        AddColumn(tSignal, tsSignal, "Mode", False, Konstanten.Spaltentyp._Integer, False, 50, "Mode")
+        AddColumn(tSignal, tsSignal, "Message", False, Konstanten.Spaltentyp._String, True, 0, "Message")
+        AddColumn(tSignal, tsSignal, "Unit", False, Konstanten.Spaltentyp._String, True, 0, "Unit")
+        AddColumn(tSignal, tsSignal, "CANdb", False, Konstanten.Spaltentyp._String, True, 0, "CANdb")
 
-        AddColumn(tSelection, ts5, "SignalAktiv", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalAktiv")
-        AddColumn(tSelection, ts5, "SignalVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalVorhanden")
-        AddColumn(tSelection, ts5, "internFormat", False, Konstanten.Spaltentyp._Boolean, False, 50, "internFormat")
-        AddColumn(tSelection, ts5, "Float", False, Konstanten.Spaltentyp._Boolean, True, 50, "Float")
-        AddColumn(tSelection, ts5, "ModeAnhaengig", False, Konstanten.Spaltentyp._Boolean, False, 50, "ModeAnhaengig")
-        AddColumn(tSelection, ts5, "SignalId", True, Konstanten.Spaltentyp._Integer, False, 50, "SignalId")
-        AddColumn(tSelection, ts5, "SignalMessage", False, Konstanten.Spaltentyp._Integer, False, 50, "SignalMessage")
-        AddColumn(tSelection, ts5, "SignalName", False, Konstanten.Spaltentyp._String, True, 200, "SignalName")
-        AddColumn(tSelection, ts5, "Wert", False, Konstanten.Spaltentyp._String, True, 0, "Wert")
-        AddColumn(tSelection, ts5, "Physical unit", False, Konstanten.Spaltentyp._String, True, 100, "Physical unit")
-        AddColumn(tSelection, ts5, "StartBit", False, Konstanten.Spaltentyp._Integer, True, 50, "Start bit")
-        AddColumn(tSelection, ts5, "Length", False, Konstanten.Spaltentyp._Integer, True, 50, "Length")
-        AddColumn(tSelection, ts5, "Format", False, Konstanten.Spaltentyp._String, True, 100, "Format")
-        AddColumn(tSelection, ts5, "Typ", False, Konstanten.Spaltentyp._String, True, 100, "Typ")
-        AddColumn(tSelection, ts5, "internTyp", False, Konstanten.Spaltentyp._Integer, False, 50, "internTyp")
-        AddColumn(tSelection, ts5, "Multiplier", False, Konstanten.Spaltentyp._Single, True, 50, "Multiplier")
-        AddColumn(tSelection, ts5, "Offset", False, Konstanten.Spaltentyp._Single, True, 50, "Offset")
-        AddColumn(tSelection, ts5, "Mode", False, Konstanten.Spaltentyp._Integer, False, 50, "Mode")
-        AddColumn(tSelection, ts5, "Message", False, Konstanten.Spaltentyp._String, True, 200, "Message")
-        AddColumn(tSelection, ts5, "Unit", False, Konstanten.Spaltentyp._String, True, 200, "Unit")
-        AddColumn(tSelection, ts5, "CANdb", False, Konstanten.Spaltentyp._String, True, 200, "CANdb")
+        AddColumn(tSelection, tsSelection, "SignalAktiv", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalAktiv")
+        AddColumn(tSelection, tsSelection, "SignalVorhanden", False, Konstanten.Spaltentyp._Boolean, False, 50, "SignalVorhanden")
+        AddColumn(tSelection, tsSelection, "internFormat", False, Konstanten.Spaltentyp._Boolean, False, 50, "internFormat")
+        AddColumn(tSelection, tsSelection, "Float", False, Konstanten.Spaltentyp._Boolean, True, 50, "Float")
+        AddColumn(tSelection, tsSelection, "ModeAnhaengig", False, Konstanten.Spaltentyp._Boolean, False, 50, "ModeAnhaengig")
+        AddColumn(tSelection, tsSelection, "SignalId", True, Konstanten.Spaltentyp._Integer, False, 50, "SignalId")
+        AddColumn(tSelection, tsSelection, "SignalMessage", False, Konstanten.Spaltentyp._Integer, False, 50, "SignalMessage")
+        AddColumn(tSelection, tsSelection, "SignalName", False, Konstanten.Spaltentyp._String, True, 200, "SignalName")
+        AddColumn(tSelection, tsSelection, "Wert", False, Konstanten.Spaltentyp._String, True, 0, "Wert")
+        AddColumn(tSelection, tsSelection, "Physical unit", False, Konstanten.Spaltentyp._String, True, 100, "Physical unit")
+        AddColumn(tSelection, tsSelection, "StartBit", False, Konstanten.Spaltentyp._Integer, True, 50, "Start bit")
+        AddColumn(tSelection, tsSelection, "Length", False, Konstanten.Spaltentyp._Integer, True, 50, "Length")
+        AddColumn(tSelection, tsSelection, "Format", False, Konstanten.Spaltentyp._String, True, 100, "Format")
+        AddColumn(tSelection, tsSelection, "Typ", False, Konstanten.Spaltentyp._String, True, 100, "Typ")
+        AddColumn(tSelection, tsSelection, "internTyp", False, Konstanten.Spaltentyp._Integer, False, 50, "internTyp")
+        AddColumn(tSelection, tsSelection, "Multiplier", False, Konstanten.Spaltentyp._Single, True, 50, "Multiplier")
+        AddColumn(tSelection, tsSelection, "Offset", False, Konstanten.Spaltentyp._Single, True, 50, "Offset")
+        AddColumn(tSelection, tsSelection, "Mode", False, Konstanten.Spaltentyp._Integer, False, 50, "Mode")
+        AddColumn(tSelection, tsSelection, "Message", False, Konstanten.Spaltentyp._String, True, 200, "Message")
+        AddColumn(tSelection, tsSelection, "Unit", False, Konstanten.Spaltentyp._String, True, 200, "Unit")
+        AddColumn(tSelection, tsSelection, "CANdb", False, Konstanten.Spaltentyp._String, True, 200, "CANdb")
 
         ' The tables must belong to myDataSet before the relations are added, since a relation
         ' only joins tables of one DataSet.
@@ -171,28 +171,28 @@ Partial Public Class J_frmMain
         myDataSet.Relations.Add(dra)
 
         'einmalige Verbindung: Hier beginnt die DATENHALTUNG und die Ansicht ...
-        ts1.MappingName = "CANdb" 'oberster Level mit dem die graph. Ansicht gestartet wird
+        tsCANdb.MappingName = "CANdb" 'oberster Level mit dem die graph. Ansicht gestartet wird
         ' Each MappingName must equal the table name, otherwise the grid uses a default style when
         ' it navigates into that table through a relation.
-        ts2.MappingName = "Unit"
-        ts3.MappingName = "Message"
-        ts4.MappingName = "Signal"
+        tsUnit.MappingName = "Unit"
+        tsMessage.MappingName = "Message"
+        tsSignal.MappingName = "Signal"
 
         ' The styles are added before SetDataBinding so the first display already uses them.
-        dgCANdb.TableStyles.Add(ts1) 'einmalig an Ansicht binden
-        dgCANdb.TableStyles.Add(ts2)
-        dgCANdb.TableStyles.Add(ts3)
-        dgCANdb.TableStyles.Add(ts4)
+        dgCANdb.TableStyles.Add(tsCANdb) 'einmalig an Ansicht binden
+        dgCANdb.TableStyles.Add(tsUnit)
+        dgCANdb.TableStyles.Add(tsMessage)
+        dgCANdb.TableStyles.Add(tsSignal)
 
         'Binden einer DataGrid an eine Table
         dgCANdb.SetDataBinding(myDataSet, "CANdb")
 
         'Datengrid für die Selection (Top-Fenster) immer READONLY (kann nicht verändert werden)
 
-        ts5.MappingName = "Selection"
+        tsSelection.MappingName = "Selection"
         ' ReadOnly is set on the style, so the selection grid cannot edit tSelection.
-        ts5.ReadOnly = True
-        dgSelection.TableStyles.Add(ts5)
+        tsSelection.ReadOnly = True
+        dgSelection.TableStyles.Add(tsSelection)
         dgSelection.SetDataBinding(myDataSet, "Selection")
 
         dgSelection.CaptionText = "Selected Signals"

@@ -101,11 +101,11 @@ Partial Public Class J_frmMain
     Public tSignal As New DataTable("Signal")
     Public tSelection As New DataTable("Selection")
 
-    Public ts1 As New DataGridTableStyle
-    Public ts2 As New DataGridTableStyle
-    Public ts3 As New DataGridTableStyle
-    Public ts4 As New DataGridTableStyle
-    Public ts5 As New DataGridTableStyle
+    Public tsCANdb As New DataGridTableStyle
+    Public tsUnit As New DataGridTableStyle
+    Public tsMessage As New DataGridTableStyle
+    Public tsSignal As New DataGridTableStyle
+    Public tsSelection As New DataGridTableStyle
     Public aktCANdbindex As Integer
     Public aktUnitindex As Integer
     Public aktMessageindex As Integer

@@ -33,7 +33,7 @@ Public Class BusMonitor
     Private Shared Function Aus() As Boolean
         Return Lies(Function() frmMain.mnuOnline.Text = "Start bus monitor" AndAlso frmMain.mnuDatei.Enabled AndAlso
                                Not frmMain.tmrOnline.Enabled AndAlso Not frmMain.Text.Contains(strGestartet) AndAlso
-                               frmMain.ts5.GridColumnStyles("Wert").Width = 0)
+                               frmMain.tsSelection.GridColumnStyles("Wert").Width = 0)
     End Function
 
     Private Shared Function Signal(ByVal strName As String) As DataRow
@@ -55,7 +55,7 @@ Public Class BusMonitor
         Assert.Equal({"Boot 6", "Load " & Ordner.TrimEnd("/"c) & "\Intern_msgadmin.TB2", "Start 2"}, Lies(Function() frmOnlineModus.ADwinSystem1.Protokoll.ToArray))
         Assert.True(Lies(Function() frmMain.Text.Contains(strGestartet) AndAlso frmMain.mnuOnline.Text = "Stop bus monitor"))
         Assert.False(Lies(Function() frmMain.mnuDatei.Enabled OrElse frmMain.mnuGruppe.Enabled OrElse frmMain.mnuEinstellungen.Enabled))
-        Assert.Equal(50, Lies(Function() frmMain.ts5.GridColumnStyles("Wert").Width))
+        Assert.Equal(50, Lies(Function() frmMain.tsSelection.GridColumnStyles("Wert").Width))
 
         Dim intSpeed As Integer = CInt(Signal("EngSpeed")("SignalId"))
         Dim intRunning As Integer = CInt(Signal("Running")("SignalId"))
@@ -78,7 +78,7 @@ Public Class BusMonitor
     Private Shared Function WertAufDemSchirm(ByVal strName As String) As Integer()
         Return Lies(Function()
                         Dim grid As DataGrid = frmMain.dgSelection
-                        Dim zelle As Rectangle = grid.RectangleToScreen(grid.GetCellBounds(frmMain.tSelection.Rows.IndexOf(Signal(strName)), frmMain.ts5.GridColumnStyles.IndexOf(frmMain.ts5.GridColumnStyles("Wert"))))
+                        Dim zelle As Rectangle = grid.RectangleToScreen(grid.GetCellBounds(frmMain.tSelection.Rows.IndexOf(Signal(strName)), frmMain.tsSelection.GridColumnStyles.IndexOf(frmMain.tsSelection.GridColumnStyles("Wert"))))
                         Using bild As New Bitmap(zelle.Width, zelle.Height), g As Graphics = Graphics.FromImage(bild)
                             g.CopyFromScreen(zelle.Location, Point.Empty, zelle.Size)
                             Return Enumerable.Range(0, bild.Width * bild.Height).Select(Function(i) bild.GetPixel(i Mod bild.Width, i \ bild.Width).ToArgb).ToArray
