@@ -18,136 +18,136 @@ Partial Public Class J_frmMain
 
 #End Region
 
-    Private Sub AddMessage(ByVal strMessageName As String, ByVal intDLC As Integer, ByVal intId As String, ByVal ID_Length As String, ByVal extendet As Boolean, Optional ByVal blnMessageAktiv As Boolean = False, Optional ByVal intMessageUnit As Integer = -1, Optional ByVal intMessageId As Integer = -1, Optional ByVal blnKonsistent As Boolean = False)
-        Dim myDrCANdb() As DataRow
+    Private Sub AddMessage(ByVal strMessageName As String, ByVal intDLC As Integer, ByVal strId As String, ByVal ID_Length As String, ByVal extendet As Boolean, Optional ByVal blnMessageAktiv As Boolean = False, Optional ByVal intMessageUnit As Integer = -1, Optional ByVal intMessageId As Integer = -1, Optional ByVal blnKonsistent As Boolean = False)
+        Dim myDrMessage() As DataRow
         ' Quotes in the name are doubled because the name is placed inside a DataTable.Select
         ' filter literal. Messages are matched by name within the current unit only.
-        myDrCANdb = tMessage.Select("MessageUnit = " & If(intMessageUnit <> -1, intMessageUnit, aktUnitindex).ToString & " AND MessageName = '" & Replace(strMessageName, "'", "''") & "'")
+        myDrMessage = tMessage.Select("MessageUnit = " & If(intMessageUnit <> -1, intMessageUnit, aktUnitindex).ToString & " AND MessageName = '" & Replace(strMessageName, "'", "''") & "'")
         ' An existing message is updated in place and marked present. aktMessageindex then points
         ' at it, so the following AddSignal calls attach to that message instead of creating a
         ' duplicate.
-        If myDrCANdb.Length = 1 Then
-            aktMessageindex = CInt(myDrCANdb(0).Item("MessageId"))
-            myDrCANdb(0).Item("DLC") = intDLC
-            myDrCANdb(0).Item("Id") = intId
-            myDrCANdb(0).Item("MessageVorhanden") = True
-            myDrCANdb(0).Item("ID_Length") = ID_Length
-            myDrCANdb(0).Item("Extendet") = extendet
+        If myDrMessage.Length = 1 Then
+            aktMessageindex = CInt(myDrMessage(0).Item("MessageId"))
+            myDrMessage(0).Item("DLC") = intDLC
+            myDrMessage(0).Item("Id") = strId
+            myDrMessage(0).Item("MessageVorhanden") = True
+            myDrMessage(0).Item("ID_Length") = ID_Length
+            myDrMessage(0).Item("Extendet") = extendet
             Exit Sub
-        ElseIf myDrCANdb.Length > 1 Then
+        ElseIf myDrMessage.Length > 1 Then
             MsgBox("The CANdb is corrupt.", , "Error")
         End If
 
-        Dim myRowCANdb As DataRow
-        myRowCANdb = tMessage.NewRow()
+        Dim myRowMessage As DataRow
+        myRowMessage = tMessage.NewRow()
         If intMessageId <> -1 Then
-            myRowCANdb("MessageId") = intMessageId
+            myRowMessage("MessageId") = intMessageId
         End If
         If intMessageUnit <> -1 Then
-            myRowCANdb("MessageUnit") = intMessageUnit
+            myRowMessage("MessageUnit") = intMessageUnit
         Else
-            myRowCANdb("MessageUnit") = aktUnitindex
+            myRowMessage("MessageUnit") = aktUnitindex
         End If
 
-        myRowCANdb("Messagename") = strMessageName
-        myRowCANdb("MessageAktiv") = blnMessageAktiv
-        myRowCANdb("DLC") = intDLC
-        myRowCANdb("Id") = intId
-        myRowCANdb("Konsistent") = blnKonsistent
-        myRowCANdb("MessageVorhanden") = True
-        myRowCANdb("ID_Length") = ID_Length
-        myRowCANdb("Extendet") = extendet
-        tMessage.Rows.Add(myRowCANdb)
+        myRowMessage("Messagename") = strMessageName
+        myRowMessage("MessageAktiv") = blnMessageAktiv
+        myRowMessage("DLC") = intDLC
+        myRowMessage("Id") = strId
+        myRowMessage("Konsistent") = blnKonsistent
+        myRowMessage("MessageVorhanden") = True
+        myRowMessage("ID_Length") = ID_Length
+        myRowMessage("Extendet") = extendet
+        tMessage.Rows.Add(myRowMessage)
         ' When no id is passed, the AutoIncrement column supplies it. Reading it back lets later
         ' signals link to this row.
-        aktMessageindex = CInt(myRowCANdb("MessageId"))
+        aktMessageindex = CInt(myRowMessage("MessageId"))
 
     End Sub
 
     Private Sub AddSignal(ByVal strSignalName As String, ByVal intStartBit As Integer, ByVal intLaenge As Integer, ByVal blninternFormat As Boolean, ByVal intTyp As Integer, ByVal dblFaktor As Double, ByVal dblOffset As Double, ByVal strEinheit As String, ByVal blnModeanhaengig As Boolean, ByVal intMode As Integer, Optional ByVal blnSignalAktiv As Boolean = False, Optional ByVal intSignalMessage As Integer = -1, Optional ByVal intSignalId As Integer = -1, Optional ByVal blnFloat As Boolean = False)
 
-        Dim myDrCANdb() As DataRow
+        Dim myDrSignal() As DataRow
         ' Signals are matched by name within the explicit message if one is given, else within the
         ' message last added by AddMessage.
         If intSignalMessage <> -1 Then
-            myDrCANdb = tSignal.Select("SignalMessage = " & intSignalMessage.ToString & " AND SignalName = '" & Replace(strSignalName, "'", "''") & "'")
+            myDrSignal = tSignal.Select("SignalMessage = " & intSignalMessage.ToString & " AND SignalName = '" & Replace(strSignalName, "'", "''") & "'")
         Else
-            myDrCANdb = tSignal.Select("SignalMessage = " & aktMessageindex.ToString & " AND SignalName = '" & Replace(strSignalName, "'", "''") & "'")
+            myDrSignal = tSignal.Select("SignalMessage = " & aktMessageindex.ToString & " AND SignalName = '" & Replace(strSignalName, "'", "''") & "'")
         End If
 
-        If myDrCANdb.Length > 1 Then
+        If myDrSignal.Length > 1 Then
             MsgBox("The CANdb is corrupt.", , "Error")
         End If
 
-        If myDrCANdb.Length = 1 Then
-            myDrCANdb(0).Item("StartBit") = intStartBit
-            myDrCANdb(0).Item("Length") = intLaenge
+        If myDrSignal.Length = 1 Then
+            myDrSignal(0).Item("StartBit") = intStartBit
+            myDrSignal(0).Item("Length") = intLaenge
             ' True is stored as "Motorola" and False as "Intel", so callers must pass the flag in
             ' this sense.
             If blninternFormat Then
-                myDrCANdb(0).Item("Format") = "Motorola"
+                myDrSignal(0).Item("Format") = "Motorola"
             Else
-                myDrCANdb(0).Item("Format") = "Intel"
+                myDrSignal(0).Item("Format") = "Intel"
             End If
-            myDrCANdb(0).Item("internFormat") = blninternFormat
+            myDrSignal(0).Item("internFormat") = blninternFormat
             ' intTyp is used as an index into strDBCsignaltypes and must be within its bounds.
-            myDrCANdb(0).Item("Typ") = strDBCsignaltypes(intTyp)
-            myDrCANdb(0).Item("internTyp") = intTyp
-            myDrCANdb(0).Item("Multiplier") = dblFaktor
-            myDrCANdb(0).Item("Offset") = dblOffset
+            myDrSignal(0).Item("Typ") = strDBCsignaltypes(intTyp)
+            myDrSignal(0).Item("internTyp") = intTyp
+            myDrSignal(0).Item("Multiplier") = dblFaktor
+            myDrSignal(0).Item("Offset") = dblOffset
             If strEinheit Is Nothing Then
-                myDrCANdb(0).Item("Physical unit") = ""
+                myDrSignal(0).Item("Physical unit") = ""
             Else
-                myDrCANdb(0).Item("Physical unit") = strEinheit
+                myDrSignal(0).Item("Physical unit") = strEinheit
             End If
-            myDrCANdb(0).Item("ModeAnhaengig") = blnModeanhaengig
-            myDrCANdb(0).Item("Mode") = intMode
-            myDrCANdb(0).Item("SignalVorhanden") = True
+            myDrSignal(0).Item("ModeAnhaengig") = blnModeanhaengig
+            myDrSignal(0).Item("Mode") = intMode
+            myDrSignal(0).Item("SignalVorhanden") = True
             Exit Sub
         End If
 
-        Dim myRowCANdb As DataRow
-        myRowCANdb = tSignal.NewRow()
+        Dim myRowSignal As DataRow
+        myRowSignal = tSignal.NewRow()
         If intSignalId <> -1 Then
-            myRowCANdb("SignalId") = intSignalId
+            myRowSignal("SignalId") = intSignalId
         End If
         If intSignalMessage <> -1 Then
-            myRowCANdb("SignalMessage") = intSignalMessage
+            myRowSignal("SignalMessage") = intSignalMessage
         Else
-            myRowCANdb("SignalMessage") = aktMessageindex
+            myRowSignal("SignalMessage") = aktMessageindex
         End If
 
-        myRowCANdb("Signalname") = strSignalName
-        myRowCANdb("SignalAktiv") = blnSignalAktiv
-        myRowCANdb("StartBit") = intStartBit
-        myRowCANdb("Length") = intLaenge
+        myRowSignal("Signalname") = strSignalName
+        myRowSignal("SignalAktiv") = blnSignalAktiv
+        myRowSignal("StartBit") = intStartBit
+        myRowSignal("Length") = intLaenge
         If blninternFormat Then
-            myRowCANdb("Format") = "Motorola"
+            myRowSignal("Format") = "Motorola"
         Else
-            myRowCANdb("Format") = "Intel"
+            myRowSignal("Format") = "Intel"
         End If
-        myRowCANdb("internFormat") = blninternFormat
-        myRowCANdb("Typ") = strDBCsignaltypes(intTyp)
-        myRowCANdb("internTyp") = intTyp
-        myRowCANdb("Multiplier") = dblFaktor
-        myRowCANdb("Offset") = dblOffset
+        myRowSignal("internFormat") = blninternFormat
+        myRowSignal("Typ") = strDBCsignaltypes(intTyp)
+        myRowSignal("internTyp") = intTyp
+        myRowSignal("Multiplier") = dblFaktor
+        myRowSignal("Offset") = dblOffset
         If strEinheit Is Nothing Then
-            myRowCANdb("Physical unit") = ""
+            myRowSignal("Physical unit") = ""
         Else
-            myRowCANdb("Physical unit") = strEinheit
+            myRowSignal("Physical unit") = strEinheit
         End If
-        myRowCANdb("ModeAnhaengig") = blnModeanhaengig
-        myRowCANdb("Mode") = intMode
+        myRowSignal("ModeAnhaengig") = blnModeanhaengig
+        myRowSignal("Mode") = intMode
         ' GetParentRow only resolves after SignalMessage is set above, and it needs existing
         ' message, unit and CANdb parents. A missing parent returns Nothing and the chained lookup
         ' throws. The names are copied into the signal row so the selection grid can show them
         ' without walking the relations.
-        myRowCANdb("Message") = myRowCANdb.GetParentRow("MessageToSignal")("MessageName")
-        myRowCANdb("Unit") = myRowCANdb.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage")("Unitname")
-        myRowCANdb("CANdb") = myRowCANdb.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage").GetParentRow("CANdbToUnit")("CANdbName")
-        myRowCANdb("Float") = blnFloat
-        myRowCANdb("SignalVorhanden") = True
-        tSignal.Rows.Add(myRowCANdb)
+        myRowSignal("Message") = myRowSignal.GetParentRow("MessageToSignal")("MessageName")
+        myRowSignal("Unit") = myRowSignal.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage")("Unitname")
+        myRowSignal("CANdb") = myRowSignal.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage").GetParentRow("CANdbToUnit")("CANdbName")
+        myRowSignal("Float") = blnFloat
+        myRowSignal("SignalVorhanden") = True
+        tSignal.Rows.Add(myRowSignal)
 
     End Sub
     Private Sub UpdateSelection()
@@ -158,36 +158,36 @@ Partial Public Class J_frmMain
         ' signals that were deselected or deleted.
         If tSelection.Rows.Count > 0 Then tSelection.Rows.Clear()
 
-        Dim myRowCANdb As DataRow
+        Dim myRowSignal As DataRow
         Dim myRowSelection As DataRow
 
-        For Each myRowCANdb In tSignal.Rows
+        For Each myRowSignal In tSignal.Rows
             ' A signal is listed only if it and its message, unit and CANdb are all selected.
             ' Clearing any ancestor hides every signal below it.
-            If CBool(myRowCANdb("SignalAktiv")) _
-                AndAlso CBool(myRowCANdb.GetParentRow("MessageToSignal")("MessageAktiv")) _
-                AndAlso CBool(myRowCANdb.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage")("UnitAktiv")) _
-                AndAlso CBool(myRowCANdb.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage").GetParentRow("CANdbToUnit")("CANdbAktiv")) Then
+            If CBool(myRowSignal("SignalAktiv")) _
+                AndAlso CBool(myRowSignal.GetParentRow("MessageToSignal")("MessageAktiv")) _
+                AndAlso CBool(myRowSignal.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage")("UnitAktiv")) _
+                AndAlso CBool(myRowSignal.GetParentRow("MessageToSignal").GetParentRow("UnitToMessage").GetParentRow("CANdbToUnit")("CANdbAktiv")) Then
                 myRowSelection = tSelection.NewRow()
-                myRowSelection("SignalId") = myRowCANdb.Item("SignalId")
-                myRowSelection("Signalname") = myRowCANdb.Item("Signalname")
-                myRowSelection("SignalAktiv") = myRowCANdb.Item("SignalAktiv")
-                myRowSelection("StartBit") = myRowCANdb.Item("StartBit")
-                myRowSelection("Length") = myRowCANdb.Item("Length")
-                myRowSelection("Format") = myRowCANdb.Item("Format")
-                myRowSelection("internFormat") = myRowCANdb.Item("internFormat")
-                myRowSelection("Typ") = myRowCANdb.Item("Typ")
-                myRowSelection("internTyp") = myRowCANdb.Item("internTyp")
-                myRowSelection("Multiplier") = myRowCANdb.Item("Multiplier")
-                myRowSelection("Offset") = myRowCANdb.Item("Offset")
-                myRowSelection("Physical unit") = myRowCANdb.Item("Physical unit")
-                myRowSelection("ModeAnhaengig") = myRowCANdb.Item("ModeAnhaengig")
-                myRowSelection("Mode") = myRowCANdb.Item("Mode")
-                myRowSelection("SignalVorhanden") = myRowCANdb.Item("SignalVorhanden")
-                myRowSelection("Message") = myRowCANdb.Item("Message")
-                myRowSelection("Unit") = myRowCANdb.Item("Unit")
-                myRowSelection("CANdb") = myRowCANdb.Item("CANdb")
-                myRowSelection("Float") = myRowCANdb.Item("Float")
+                myRowSelection("SignalId") = myRowSignal.Item("SignalId")
+                myRowSelection("Signalname") = myRowSignal.Item("Signalname")
+                myRowSelection("SignalAktiv") = myRowSignal.Item("SignalAktiv")
+                myRowSelection("StartBit") = myRowSignal.Item("StartBit")
+                myRowSelection("Length") = myRowSignal.Item("Length")
+                myRowSelection("Format") = myRowSignal.Item("Format")
+                myRowSelection("internFormat") = myRowSignal.Item("internFormat")
+                myRowSelection("Typ") = myRowSignal.Item("Typ")
+                myRowSelection("internTyp") = myRowSignal.Item("internTyp")
+                myRowSelection("Multiplier") = myRowSignal.Item("Multiplier")
+                myRowSelection("Offset") = myRowSignal.Item("Offset")
+                myRowSelection("Physical unit") = myRowSignal.Item("Physical unit")
+                myRowSelection("ModeAnhaengig") = myRowSignal.Item("ModeAnhaengig")
+                myRowSelection("Mode") = myRowSignal.Item("Mode")
+                myRowSelection("SignalVorhanden") = myRowSignal.Item("SignalVorhanden")
+                myRowSelection("Message") = myRowSignal.Item("Message")
+                myRowSelection("Unit") = myRowSignal.Item("Unit")
+                myRowSelection("CANdb") = myRowSignal.Item("CANdb")
+                myRowSelection("Float") = myRowSignal.Item("Float")
                 tSelection.Rows.Add(myRowSelection)
             End If
         Next
@@ -401,38 +401,38 @@ Partial Public Class J_frmMain
         dgCANdb.NavigateBack()
         dgCANdb.NavigateBack()
         dgCANdb.NavigateBack()
-        Dim myLong As Integer = 0
+        Dim intZeile As Integer = 0
 
-        Dim myRowCANdb1 As DataRow
-        Dim myRowCANdb2 As DataRow
-        Dim myRowCANdb3 As DataRow
+        Dim myRowCANdb As DataRow
+        Dim myRowUnit As DataRow
+        Dim myRowMessage As DataRow
 
         If Not (CANdbId = -1) Then
-            For Each myRowCANdb1 In tCANdb.Rows
-                If CType(myRowCANdb1("CANdbId"), Integer) = CANdbId Then
-                    dgCANdb.NavigateTo(myLong, "CANdbToUnit")
+            For Each myRowCANdb In tCANdb.Rows
+                If CType(myRowCANdb("CANdbId"), Integer) = CANdbId Then
+                    dgCANdb.NavigateTo(intZeile, "CANdbToUnit")
                 End If
-                myLong += 1
+                intZeile += 1
             Next
         End If
 
-        myLong = 0
+        intZeile = 0
         If Not (UnitId = -1) Then
-            For Each myRowCANdb2 In tUnit.Select("UnitCANdb = " & CANdbId.ToString)
-                If CType(myRowCANdb2("UnitId"), Integer) = UnitId Then
-                    dgCANdb.NavigateTo(myLong, "UnitToMessage")
+            For Each myRowUnit In tUnit.Select("UnitCANdb = " & CANdbId.ToString)
+                If CType(myRowUnit("UnitId"), Integer) = UnitId Then
+                    dgCANdb.NavigateTo(intZeile, "UnitToMessage")
                 End If
-                myLong += 1
+                intZeile += 1
             Next
         End If
 
-        myLong = 0
+        intZeile = 0
         If Not (MessageId = -1) Then
-            For Each myRowCANdb3 In tMessage.Select("MessageUnit = " & UnitId.ToString)
-                If CType(myRowCANdb3("MessageId"), Integer) = MessageId Then
-                    dgCANdb.NavigateTo(myLong, "MessageToSignal")
+            For Each myRowMessage In tMessage.Select("MessageUnit = " & UnitId.ToString)
+                If CType(myRowMessage("MessageId"), Integer) = MessageId Then
+                    dgCANdb.NavigateTo(intZeile, "MessageToSignal")
                 End If
-                myLong += 1
+                intZeile += 1
             Next
         End If
 
@@ -566,25 +566,25 @@ Partial Public Class J_frmMain
 
     Private Sub MnuCANdbUpdaten_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCANdbUpdaten.Click
 
-        Dim myRowCANdb1 As DataRow
-        Dim myRowCANdb2 As DataRow
-        Dim myRowCANdb3 As DataRow
-        Dim myRowCANdb4 As DataRow
+        Dim myRowCANdb As DataRow
+        Dim myRowUnit As DataRow
+        Dim myRowMessage As DataRow
+        Dim myRowSignal As DataRow
 
         ' Mark and sweep: every row is first marked as not present. Reloading each file sets the
         ' flag back to True on rows it matches by name, and the loop below deletes whatever stays
         ' False. Surviving rows keep their ids and their Aktiv selections.
-        For Each myRowCANdb1 In myDataSet.Tables("CANdb").Rows
-            myRowCANdb1("CANdbVorhanden") = False
+        For Each myRowCANdb In myDataSet.Tables("CANdb").Rows
+            myRowCANdb("CANdbVorhanden") = False
 
-            For Each myRowCANdb2 In myRowCANdb1.GetChildRows("CANdbToUnit")
-                myRowCANdb2("UnitVorhanden") = False
+            For Each myRowUnit In myRowCANdb.GetChildRows("CANdbToUnit")
+                myRowUnit("UnitVorhanden") = False
 
-                For Each myRowCANdb3 In myRowCANdb2.GetChildRows("UnitToMessage")
-                    myRowCANdb3("MessageVorhanden") = False
+                For Each myRowMessage In myRowUnit.GetChildRows("UnitToMessage")
+                    myRowMessage("MessageVorhanden") = False
 
-                    For Each myRowCANdb4 In myRowCANdb3.GetChildRows("MessageToSignal")
-                        myRowCANdb4("SignalVorhanden") = False
+                    For Each myRowSignal In myRowMessage.GetChildRows("MessageToSignal")
+                        myRowSignal("SignalVorhanden") = False
                     Next
                 Next
             Next
@@ -592,27 +592,27 @@ Partial Public Class J_frmMain
 
         AnsichtRekonstruieren()
 
-        For Each myRowCANdb1 In myDataSet.Tables("CANdb").Rows
+        For Each myRowCANdb In myDataSet.Tables("CANdb").Rows
             ' If one reload fails, the sweep never runs and all rows keep their Vorhanden flags at
             ' False until the next update.
-            If Not ladeCANdb(False, CStr(myRowCANdb1("CANdbName")), Not (True)) Then Exit Sub
+            If Not ladeCANdb(False, CStr(myRowCANdb("CANdbName")), Not (True)) Then Exit Sub
         Next
 
-        For Each myRowCANdb1 In myDataSet.Tables("CANdb").Select()
-            If Not CBool(myRowCANdb1("CANdbVorhanden")) Then
-                myRowCANdb1.Delete()
+        For Each myRowCANdb In myDataSet.Tables("CANdb").Select()
+            If Not CBool(myRowCANdb("CANdbVorhanden")) Then
+                myRowCANdb.Delete()
             Else
-                For Each myRowCANdb2 In myRowCANdb1.GetChildRows("CANdbToUnit")
-                    If Not CBool(myRowCANdb2("UnitVorhanden")) Then
-                        myRowCANdb2.Delete()
+                For Each myRowUnit In myRowCANdb.GetChildRows("CANdbToUnit")
+                    If Not CBool(myRowUnit("UnitVorhanden")) Then
+                        myRowUnit.Delete()
                     Else
-                        For Each myRowCANdb3 In myRowCANdb2.GetChildRows("UnitToMessage")
-                            If Not CBool(myRowCANdb3("MessageVorhanden")) Then
-                                myRowCANdb3.Delete()
+                        For Each myRowMessage In myRowUnit.GetChildRows("UnitToMessage")
+                            If Not CBool(myRowMessage("MessageVorhanden")) Then
+                                myRowMessage.Delete()
                             Else
-                                For Each myRowCANdb4 In myRowCANdb3.GetChildRows("MessageToSignal")
-                                    If Not CBool(myRowCANdb4("SignalVorhanden")) Then
-                                        myRowCANdb4.Delete()
+                                For Each myRowSignal In myRowMessage.GetChildRows("MessageToSignal")
+                                    If Not CBool(myRowSignal("SignalVorhanden")) Then
+                                        myRowSignal.Delete()
                                     End If
                                 Next
                             End If
