@@ -26,7 +26,7 @@ Partial Public Class J_frmMain
                         ' The processor switch is "P" plus the combo text from its second
                         ' character on, so a text whose remainder is 9 gives "P9".
                         Dim Prozessor As String = "P" & Mid(main.frmOnlineModus.J_CmbProzessor_BM.Text, 2)
-                        Dim btlfile, cmpdirectory, strprocess, erfile As String
+                        Dim btlfile, cmpfile, strprocess, erfile As String
                         Dim adbcomp As System.IO.FileInfo
                         If Prozessor = "P9" Then
                             btlfile = main.frmOnlineModus.J_drsBtlDirectory.pathname & "\adwinS" & Mid(main.frmOnlineModus.J_CmbProzessor_BM.Text, 2) & ".btl"
@@ -34,8 +34,8 @@ Partial Public Class J_frmMain
                             btlfile = main.frmOnlineModus.J_drsBtlDirectory.pathname & "\adwin" & Mid(main.frmOnlineModus.J_CmbProzessor_BM.Text, 2) & ".btl"
                         End If
                         strprocess = ""
-                        cmpdirectory = main.frmOnlineModus.J_drsADBasicDirectory.pathname & "\ADbasicCompiler.exe"
-                        adbcomp = New System.IO.FileInfo(cmpdirectory)
+                        cmpfile = main.frmOnlineModus.J_drsADBasicDirectory.pathname & "\ADbasicCompiler.exe"
+                        adbcomp = New System.IO.FileInfo(cmpfile)
                         ' The binary extension depends on the processor and ends with the process
                         ' number, e.g. P11 with process number 1 gives "Intern_msgadmin.TB1".
                         If Prozessor = "P9" Then strprocess = Application.StartupPath & "\Intern_msgadmin.T9" & main.frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString
@@ -44,8 +44,8 @@ Partial Public Class J_frmMain
                         If Prozessor = "P12" Then
                             strprocess = Application.StartupPath & "\Intern_msgadmin.TC" & main.frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString
                             ' P12 uses a different compiler executable than the other processors.
-                            cmpdirectory = main.frmOnlineModus.J_drsADBasicDirectory.pathname & "\ADbasic_C.exe"
-                            adbcomp = New System.IO.FileInfo(cmpdirectory)
+                            cmpfile = main.frmOnlineModus.J_drsADBasicDirectory.pathname & "\ADbasic_C.exe"
+                            adbcomp = New System.IO.FileInfo(cmpfile)
                         End If
                         erfile = Application.StartupPath & "\Intern_msgadmin.ERR"
                         Dim filerprocess As New IO.FileInfo(strprocess)
@@ -58,18 +58,18 @@ Partial Public Class J_frmMain
                         ' The interface include must be regenerated before compiling, because the
                         ' compiler reads it.
                         main.frmMain.Quellcode_erstellen(Application.StartupPath & "\Intern.INC", True, False)
-                        Dim aruargument, dinrich As String
+                        Dim arguments, includeswitch As String
                         If adbcomp.Exists = True Then 'Vorhandensein der Basic-Compiler
-                            dinrich = " /SL " 'Directory des Interface-Includes
+                            includeswitch = " /SL " 'Directory des Interface-Includes
                             ' Any system not listed keeps the /SL include directory.
-                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold" Then dinrich = " /SG "
-                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold II" Then dinrich = " /SGII "
-                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro" Then dinrich = " /SP "
-                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro II" Then dinrich = " /SPII "
-                            aruargument = "/M /LG /" & Prozessor & dinrich & """" & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN" & main.frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1"
+                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold" Then includeswitch = " /SG "
+                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinGold II" Then includeswitch = " /SGII "
+                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro" Then includeswitch = " /SP "
+                            If main.frmOnlineModus.J_CmbADwinSystem_BM.SelectedItem = "ADwinPro II" Then includeswitch = " /SPII "
+                            arguments = "/M /LG /" & Prozessor & includeswitch & """" & Application.StartupPath & "\Intern_msgadmin.BAS"" /ET /O1 /PN" & main.frmOnlineModus.J_nmbProzessnummer.IntegerWert.ToString & " /PH /PD3000 /V1"
                             ' Process.Start returns without waiting for the compiler, so
                             ' completion is detected by polling for its output files.
-                            System.Diagnostics.Process.Start(cmpdirectory, aruargument)
+                            System.Diagnostics.Process.Start(cmpfile, arguments)
                         Else
                             MsgBox("The ADbasic compiler could not be found. The bus monitor will not be activated.",, "Error")
                             Exit Sub
@@ -162,7 +162,7 @@ Partial Public Class J_frmMain
         Dim LongDaten() As Integer
         Dim FloatDaten() As Single
         Dim i As Integer
-        Dim Lgde As Short
+        Dim FloatDatenLade As Short
 
         Dim LongDatenLade As Short = main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbLongData.IntegerWert).Length
         Dim antwort As ADwin.Driver.CommunicationState = main.frmOnlineModus.ADwinSystem1.TestCommunication()
@@ -183,13 +183,13 @@ Partial Public Class J_frmMain
         ' ReDim with n gives indices 0..n. Reads and loops start at 1, so element 0 stays unused
         ' and the count matches the last index.
         ReDim LongDaten(LongDatenLade)
-        Lgde = main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbFloatData.IntegerWert).Length
-        ReDim FloatDaten(Lgde)
+        FloatDatenLade = main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbFloatData.IntegerWert).Length
+        ReDim FloatDaten(FloatDatenLade)
         If LongDatenLade > 0 Then
             main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbLongData.IntegerWert).GetAsInt32(1, LongDatenLade, LongDaten, 1)
         End If
-        If Lgde > 0 Then
-            main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbFloatData.IntegerWert).GetAsSingle(1, Lgde, FloatDaten, 1)
+        If FloatDatenLade > 0 Then
+            main.frmOnlineModus.ADwinSystem1.Datas(main.frmOnlineModus.J_nmbFloatData.IntegerWert).GetAsSingle(1, FloatDatenLade, FloatDaten, 1)
         End If
         ' Rows of tSelection are updated in place; signals not found in either array keep their
         ' previous Wert.
@@ -209,7 +209,7 @@ Partial Public Class J_frmMain
             Next i
             ' The float pairs are searched after the long pairs, so if a SignalID appears in both,
             ' the float value overwrites the long one.
-            For i = 1 To Lgde Step 2
+            For i = 1 To FloatDatenLade Step 2
                 If FloatDaten(i) = CInt(nv_row("SignalID")) Then
                     ' The float sentinel test is "greater than Int32.MinValue", so any float at or
                     ' below that value clears Wert.
@@ -244,9 +244,8 @@ Partial Public Class J_frmMain
         Dim UnitCANdb As DataRow
         Dim Message As DataRow
         Dim CurrentSignal As DataRow
-        Dim IsCANdbSelected As DataRow()
-        Dim IsMessageSelected As DataRow()
-        Dim problem As DataRow()
+        Dim CANdbUnits As DataRow()
+        Dim UnitMessages As DataRow()
 
         check_l1 = False
         check_decimal = False
@@ -346,13 +345,13 @@ Partial Public Class J_frmMain
                 Next
             Else
                 If MessageId = -1 Then
-                    IsCANdbSelected = myDataSet.Tables("CANdb").Rows(intUnitreihe).GetChildRows("CANdbToUnit")
+                    CANdbUnits = myDataSet.Tables("CANdb").Rows(intUnitreihe).GetChildRows("CANdbToUnit")
                     ' Below the top level, parents are only switched on when selecting, never
                     ' switched off on deselect.
                     If newValue = True And Spaltenname = "SignalAktiv" Then
-                        IsCANdbSelected(intMessagereihe)("UnitAktiv") = newValue
+                        CANdbUnits(intMessagereihe)("UnitAktiv") = newValue
                     End If
-                    For Each Message In IsCANdbSelected(intMessagereihe).GetChildRows("UnitToMessage")
+                    For Each Message In CANdbUnits(intMessagereihe).GetChildRows("UnitToMessage")
                         If Spaltenname = "SignalAktiv" Then Message("MessageAktiv") = newValue
                         For Each CurrentSignal In Message.GetChildRows("MessageToSignal")
                             If check_l1 = True Then
@@ -376,16 +375,16 @@ Partial Public Class J_frmMain
                         Next
                     Next
                 Else
-                    problem = myDataSet.Tables("CANdb").Rows(intUnitreihe).GetChildRows("CANdbToUnit")
-                    IsMessageSelected = problem(intMessagereihe).GetChildRows("UnitToMessage")
+                    CANdbUnits = myDataSet.Tables("CANdb").Rows(intUnitreihe).GetChildRows("CANdbToUnit")
+                    UnitMessages = CANdbUnits(intMessagereihe).GetChildRows("UnitToMessage")
                     If newValue = True And Spaltenname = "SignalAktiv" Then
                         myDataSet.Tables("CANdb").Rows(intUnitreihe)("CandbAktiv") = newValue
-                        problem(intMessagereihe)("UnitAktiv") = newValue
-                        IsMessageSelected(intSignalreihe)("MessageAktiv") = newValue
+                        CANdbUnits(intMessagereihe)("UnitAktiv") = newValue
+                        UnitMessages(intSignalreihe)("MessageAktiv") = newValue
                     End If
                     ' At message level the multiplier and decimal filters are not evaluated; every
                     ' signal gets newValue.
-                    For Each CurrentSignal In IsMessageSelected(intSignalreihe).GetChildRows("MessageToSignal")
+                    For Each CurrentSignal In UnitMessages(intSignalreihe).GetChildRows("MessageToSignal")
                         CurrentSignal(Spaltenname) = newValue
                     Next
                 End If
