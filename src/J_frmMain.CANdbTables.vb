@@ -480,16 +480,12 @@ Partial Public Class J_frmMain
 
         ' Clicks in these two columns set flags for a pending selection update.
         ' blnRowChangednmerker is raised only when the row differs from the last one clicked.
-        If myHitTest.Column = 0 Or myHitTest.Column = 9 Then
+        If myHitTest.Column = intAktivColumn Or myHitTest.Column = intFloatColumn Then
             blnUpdateSelectionmerker = True
             If Not (intOldRow = myHitTest.Row) Then
                 blnRowChangednmerker = True
             End If
 
-            If Not (intOldRow = myHitTest.Row) Then
-                blnRowChangednmerker = True
-
-            End If
             intOldRow = myHitTest.Row
 
         End If

@@ -459,7 +459,7 @@ Partial Public Class J_frmMain
                                     ' Each message takes two boxes, send then receive, counting
                                     ' from 1. Seven messages use boxes 1 to 14; the eighth would
                                     ' need 15 and 16, so the run stops before any file is opened.
-                                    If Variablen.intAktMessagebox > 15 Then
+                                    If Variablen.intAktMessagebox > intAktMessageboxMax Then
                                         MsgBox("There are to many messages for fix allocation of the messageboxes." & vbCrLf & "The creation of the include file will be stopped.", MsgBoxStyle.OkOnly, "Configurationerror")
 
                                         ' The progress window closes with the run.
@@ -482,7 +482,7 @@ Partial Public Class J_frmMain
                                 ' array. Online mode always uses the global form.
                                 If main.frmADwin.J_ChbDatenglobal.Checked Or blnOnlinemode = True Then   'Globaler Variablen.
                                     'Variablen für die MessageBoxen. In diesem Bereich werden die Einträge erzeugt.
-                                    FunktioneDesInculdeDefinitioneArray.Add("#DEFINE " & strMessagename & " " & (Variablen.intAktMessage * 12).ToString & "   ''<HIDE>")
+                                    FunktioneDesInculdeDefinitioneArray.Add("#DEFINE " & strMessagename & " " & (Variablen.intAktMessage * intByteProMessage).ToString & "   ''<HIDE>")
                                 Else   'Lokale Variablen.
                                     FunktioneDesInculdeDefinitioneArray.Add("DIM " & strMessagename & "[12] AS LONG")
                                 End If
@@ -1482,10 +1482,10 @@ Partial Public Class J_frmMain
                 End If
                 If (main.frmADwin.J_rdbcan_noMultible.Checked = True) And blnOnlinemode = False Then
                     ' For example, 4 modules and 3 messages give DATA_n[8][36].
-                    FunktioneDesInculdeDefinitioneArray.Insert(0, "DIM " & SendeArray & "[" & CStr(anzMaxModulCanchip) & "][" & (CreationCounter * 12).ToString & "] AS LONG  ' Array to store the current CAN values")
+                    FunktioneDesInculdeDefinitioneArray.Insert(0, "DIM " & SendeArray & "[" & CStr(anzMaxModulCanchip) & "][" & (CreationCounter * intByteProMessage).ToString & "] AS LONG  ' Array to store the current CAN values")
                 Else
                     'Feste Übergabe der Kanalnummer, um eine Laufzeit Optimierung zu erzielen. 
-                    FunktioneDesInculdeDefinitioneArray.Insert(0, "DIM " & SendeArray & "[" & (CreationCounter * 12).ToString & "] AS LONG  ' Array to store the current CAN values")
+                    FunktioneDesInculdeDefinitioneArray.Insert(0, "DIM " & SendeArray & "[" & (CreationCounter * intByteProMessage).ToString & "] AS LONG  ' Array to store the current CAN values")
                 End If
                 If blnOnlinemode Then
                     If FloatCounter > 0 Then
@@ -1630,18 +1630,18 @@ Partial Public Class J_frmMain
                     FunktioneDesInculdeCodeArray.Add(strEinzug & "FOR i = 0  TO " & CStr(CreationCounter - 1))
                     incEinzug()
                     'Daten nach SendArray
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "IF (ret = " & SendeArray & ModulAdresse & "[(i * " & CStr(12) & ") + 10]) THEN")
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "IF (ret = " & SendeArray & ModulAdresse & "[(i * " & CStr(intByteProMessage) & ") + 10]) THEN")
                     incEinzug()
                     FunktioneDesInculdeCodeArray.Add(strEinzug & "FOR j = 1 TO 9")
                     incEinzug()
                     ' After READ_MSG the generated code treats CAN_MSG[1..8] as data bytes and
                     ' CAN_MSG[9] as the length. The same layout is used when Send_ fills CAN_MSG
                     ' for transmitting.
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(12) & ") + j] = CAN_MSG[j]")
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(intByteProMessage) & ") + j] = CAN_MSG[j]")
                     decEinzug()
                     FunktioneDesInculdeCodeArray.Add(strEinzug & "NEXT j")
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(12) & ") + 11] = READ_TIMER()")
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(12) & ") + 12] = 0")   'Falls vorhanden wird die aktuallisierung der Nachricht quittiert.
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(intByteProMessage) & ") + 11] = READ_TIMER()")
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & SendeArray & ModulAdresse & "[(i * " & CStr(intByteProMessage) & ") + 12] = 0")   'Falls vorhanden wird die aktuallisierung der Nachricht quittiert.
                     decEinzug()
                     FunktioneDesInculdeCodeArray.Add(strEinzug & "ENDIF")
                     decEinzug()
@@ -1672,24 +1672,24 @@ Partial Public Class J_frmMain
                     ' At 500000 baud, 500000 / 92 is about 5434.78, giving 184000 here, 55200 for
                     ' T11 and 7360 for any other processor. CLng rounds to nearest. A baud rate of
                     ' 0 makes the quotient infinite, and CLng throws an OverflowException.
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(1000000000 / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT12ProzessorTakt / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
                 Else
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(1000000000 / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT12ProzessorTakt / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
                 End If
                 decEinzug()
                 FunktioneDesInculdeCodeArray.Add("#ELSE")
                 FunktioneDesInculdeCodeArray.Add("#IF PROZESSOR = T11 THEN")
                 incEinzug()
                 If blnOnlinemode Then
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(300000000 / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT11ProzessorTakt / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
                 Else
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(300000000 / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT11ProzessorTakt / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
                 End If
                 FunktioneDesInculdeCodeArray.Add("#ELSE")
                 If blnOnlinemode Then
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(40000000 / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT9ProzessorTakt / (main.frmOnlineModus.J_NmbBaudrate.IntegerWert / 92))))
                 Else
-                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(40000000 / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
+                    FunktioneDesInculdeCodeArray.Add(strEinzug & "PROCESSDELAY = " & CStr(CLng(intT9ProzessorTakt / (main.frmADwin.J_NmbBaudrate.IntegerWert / 92))))
                 End If
                 decEinzug()
                 FunktioneDesInculdeCodeArray.Add("#ENDIF")

@@ -26,7 +26,7 @@ Partial Public Class J_frmMain
     ' Clicks in column 0 or 9 refresh only if a row change is also pending; both flags are cleared
     ' first so one change triggers one UpdateSelection.
     If blnUpdateSelectionmerker = True AndAlso _
-       ((myHitTest.Column <> 0 And myHitTest.Column <> 9) Or blnRowChangednmerker = True) Then
+       ((myHitTest.Column <> intAktivColumn And myHitTest.Column <> intFloatColumn) Or blnRowChangednmerker = True) Then
       blnUpdateSelectionmerker = False
       blnRowChangednmerker = False
       UpdateSelection()
