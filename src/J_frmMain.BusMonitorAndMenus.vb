@@ -18,10 +18,10 @@ Partial Public Class J_frmMain
                 Else
                     strMeldung = "Starting the bus monitor will load an additional process on the ADwin system. This may violate your existing application." & vbCrLf & "Start the bus monitor anyway?"
                 End If
-                ' InStr returns 0 when strOnline is not in the title, and False converts to 0, so
-                ' this start branch runs only while the title lacks the online marker. The title
-                ' text is the only running flag.
-                If InStr(Me.Text, strOnline) = False Then
+                ' InStr returns 0 when strOnline is not in the title, so this start branch runs
+                ' only while the title lacks the online marker. The title text is the only running
+                ' flag.
+                If InStr(Me.Text, strOnline) = 0 Then
                     If MsgBox(strMeldung, MsgBoxStyle.YesNo, "Warning") = MsgBoxResult.Yes Then
                         ' The processor switch is "P" plus the combo text from its second
                         ' character on, so a text whose remainder is 9 gives "P9".
@@ -406,13 +406,13 @@ Partial Public Class J_frmMain
                 blnUpdateSelectionmerker = False
                 blnHandNavigation = True
                 dgCANdb.NavigateBack()
-                If MessageId <> CInt(-1) Then
+                If MessageId <> -1 Then
                     dgCANdb.NavigateTo(intSignalreihe, "MessageToSignal")
                 Else
-                    If UnitId <> CInt(-1) Then
+                    If UnitId <> -1 Then
                         dgCANdb.NavigateTo(intMessagereihe, "UnitToMessage")
                     Else
-                        If CANdbId <> CInt(-1) Then
+                        If CANdbId <> -1 Then
                             dgCANdb.NavigateTo(intUnitreihe, "CANdbToUnit")
                         End If
                     End If

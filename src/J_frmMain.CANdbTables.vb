@@ -357,7 +357,7 @@ Partial Public Class J_frmMain
 
             For k = 0 To CType(CType(Candbfiles.Item(0), Quellfile).arlUnit.Item(CInt(j)), QuellUnit).arlMessage.Count - 1
 
-                Dim myMessage As New QuellMessage
+                Dim myMessage As QuellMessage
                 Dim strextendet As String
                 Dim blnextendet As Boolean
                 myMessage = CType(CType(CType(Candbfiles.Item(0), Quellfile).arlUnit.Item(CInt(j)), QuellUnit).arlMessage.Item(CInt(k)), QuellMessage)
@@ -374,7 +374,7 @@ Partial Public Class J_frmMain
                 AddMessage(myMessage.MsgName, myMessage.DLC, CStr(myMessage.VectorId), strextendet, blnextendet, False, -1, -1, False)
 
                 For l = 0 To CType(CType(CType(Candbfiles.Item(0), Quellfile).arlUnit.Item(CInt(j)), QuellUnit).arlMessage.Item(CInt(k)), QuellMessage).arlSignals.Count - 1
-                    Dim mysignal As New QuellSignal
+                    Dim mysignal As QuellSignal
                     mysignal = CType(CType(CType(CType(Candbfiles.Item(0), Quellfile).arlUnit.Item(CInt(j)), QuellUnit).arlMessage.Item(CInt(k)), QuellMessage).arlSignals.Item(CInt(l)), QuellSignal)
                     AddSignal(mysignal.SigName, mysignal.SBit, mysignal.bits, Not CBool(mysignal.Motorola), mysignal.Typ, mysignal.Factor, mysignal.Offset, mysignal.Unitstr, CBool(mysignal.ModeDependent), mysignal.ModeValue, False, -1, -1, False)
                 Next
@@ -503,7 +503,7 @@ Partial Public Class J_frmMain
     Private Sub DataGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgCANdb.Click
         ' For a Simulink target, signals always follow the selection of their message, so a
         ' message is selected or cleared as a whole.
-        If (CType(main.frmADwin.jcmbADwinSystem, ComboBox).Text = "Simulink") Then
+        If (main.frmADwin.jcmbADwinSystem.Text = "Simulink") Then
             Dim myRowMessage As DataRow
             Dim myRowSignal As DataRow
             For Each myRowMessage In myDataSet.Tables("Message").Rows
@@ -550,8 +550,7 @@ Partial Public Class J_frmMain
 
     Private Sub MnuCANdbLaden_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCANdbLaden.Click
 
-        Dim blnreturn As Boolean
-        blnreturn = ladeCANdb(True, "", Not (True))
+        ladeCANdb(True, "", False)
 
         ' Ids of a freshly loaded file are converted only when the grid is in hex mode.
         If mnuHEX.Checked Then
@@ -591,7 +590,7 @@ Partial Public Class J_frmMain
         For Each myRowCANdb In myDataSet.Tables("CANdb").Rows
             ' If one reload fails, the sweep never runs and all rows keep their Vorhanden flags at
             ' False until the next update.
-            If Not ladeCANdb(False, CStr(myRowCANdb("CANdbName")), Not (True)) Then Exit Sub
+            If Not ladeCANdb(False, CStr(myRowCANdb("CANdbName")), False) Then Exit Sub
         Next
 
         For Each myRowCANdb In myDataSet.Tables("CANdb").Select()

@@ -227,13 +227,12 @@ Partial Public Class J_frmMain
 #End Region
 
     ''' <summary>
-    ''' Returns True when at least one of the two entries fails to parse and False only when both
-    ''' parse, so callers treat True as "invalid input".
+    ''' Returns True when at least one of the two entries fails to parse as a whole number and False
+    ''' only when both parse, so True means a decimal number.
     ''' </summary>
     Function check_decimalnumber(ByVal number1 As String, ByVal number2 As String) As Boolean
 
         Dim value As Double
-        Dim Rueckgabe As Boolean = True
         ' NumberStyles.Integer allows leading/trailing white space and a leading sign, but no
         ' decimal point, exponent or thousands separator, so "1.5" fails despite the Double
         ' target.
@@ -242,12 +241,7 @@ Partial Public Class J_frmMain
         ' success flags matter.
         Dim wert2 As Boolean = Double.TryParse(number2, Globalization.NumberStyles.Integer, CultureInfo.CurrentCulture, value)
         ' An empty or Nothing entry fails TryParse and so makes the result True.
-        If (wert1 And wert2) = True Then
-            Rueckgabe = False
-            Return Rueckgabe
-        Else
-            Return Rueckgabe
-        End If
+        Return Not (wert1 And wert2)
 
     End Function
 

@@ -33,7 +33,6 @@ Friend Module main
         If Environment.GetCommandLineArgs.Length >= 4 Then
             If Environment.GetCommandLineArgs(1) = "GB" Then
                 astrOutput = New ArrayList
-                astrOutput.Clear()
                 frmMain.WindowState = FormWindowState.Minimized
                 frmMain.Show()
                 frmMain.WindowState = FormWindowState.Minimized
@@ -57,8 +56,7 @@ Friend Module main
 
                 ' A missing-error list still gets one line, so the log always states a result.
                 If astrOutput.Count = 0 Then
-                    Dim strNoError As String = "Das Includefile wurde ohne Fehler erstellt."
-                    astrOutput.Add(strNoError)
+                    astrOutput.Add("Das Includefile wurde ohne Fehler erstellt.")
                 End If
 
                 For Each strError In astrOutput
