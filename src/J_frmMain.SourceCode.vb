@@ -299,9 +299,9 @@ Partial Public Class J_frmMain
             If Not blnBeispiel Then
                 ' A CANdb that fails to load ends the whole run. Exceptions thrown while loading
                 ' are ignored, and the next CANdb is tried.
-                For Each SelectedPath As DataRow In myDataSet.Tables("CANdb").Rows
+                For Each CANdbRow As DataRow In myDataSet.Tables("CANdb").Rows
                     Try
-                        If Not ladeCANdb(False, CStr(SelectedPath("CANdbName")), False) Then
+                        If Not ladeCANdb(False, CStr(CANdbRow("CANdbName")), False) Then
                             frmProgress.Dispose()
                             Exit Sub
                         End If
@@ -448,7 +448,7 @@ Partial Public Class J_frmMain
                                 Else    'Eine "read_"-Funktion für den jeweiligen Nachrichtentyp.
                                     ReadMsgboxControllerHeader = ADdevice & "Read_Msg"
                                 End If
-                                Dim intVorherigeVariable As String = ""
+                                Dim strVorherigeMessage As String = ""
                                 If main.frmADwin.J_rtbMessageboxFest.Checked = True And blnOnlinemode = False Then
                                     'Nutzung von festen Meldungsboxen.
                                     'Hochzählen der aktuell genutzten Messageboxnummer (pro CAN Modul)
@@ -807,7 +807,7 @@ Partial Public Class J_frmMain
                                     strPhysicalUnit = CStr(MessageSignalRow("Physical unit"))
                                     ' Read_ returns FLOAT for internTyp 2 or a set Float column;
                                     ' Simulink uses double and int32 instead.
-                                    If CInt(MessageSignalRow("internTyp")) = 2 Or FloatSignal Then
+                                    If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Or FloatSignal Then
                                         'Bei der Nutzung von ADwin Float ist der Sendewert als Float zu kennzeichnen.
                                         strRueckgabe = "FLOAT"
                                         If boolSimulinkCreation Then
@@ -848,18 +848,18 @@ Partial Public Class J_frmMain
                                                 strMessagename = CStr(UnitRow("Unitname")) & "_" & CStr(MessageRow("MessageName"))
                                             End If
 
-                                            ' intVorherigeVariable is reset for each message, so
+                                            ' strVorherigeMessage is reset for each message, so
                                             ' this branch fires on the first active signal of
                                             ' every message. It restarts the signal list and
                                             ' records where that message's Simulink block begins.
                                             ' strSimSignalName is reset only per CANdb, so it
                                             ' keeps growing, e.g. "Status (ID 256)|Speed (ID
                                             ' 512)".
-                                            If strMessagename <> intVorherigeVariable Then
+                                            If strMessagename <> strVorherigeMessage Then
                                                 strSimSignalId = ""
                                                 intStartIdSignal = SimulinkReadCodeArray.Count
                                                 intLastId = SimulinkWriteCodeArray.Count
-                                                intVorherigeVariable = strMessagename
+                                                strVorherigeMessage = strMessagename
                                                 If strSimSignalName.Length = 0 Then
                                                     strSimSignalName = strMessagename & " (ID " & CStr(MessageRow("ID")) & ")"
                                                 Else
@@ -922,7 +922,7 @@ Partial Public Class J_frmMain
                                                     ' from it through CAST_FLOATTOLONG, so Offset and
                                                     ' Multiplier do not reach the written bits on this
                                                     ' path.
-                                                    If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                    If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                         FunktioneDesInculdeCodeArray.Add(strEinzug & "Fvalue = value")
                                                         FunktioneDesInculdeCodeArray.Add(strEinzug & "Ivalue = CAST_FLOATTOLONG(Fvalue)")
                                                     Else
@@ -991,7 +991,7 @@ Partial Public Class J_frmMain
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "bytes_belegt = 0")
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "bit_high_byte = " & CInt(MessageSignalRow("StartBit")) + CInt(MessageSignalRow("Length")) - 1 - Int((CInt(MessageSignalRow("StartBit")) + CInt(MessageSignalRow("Length")) - 1) / 8) * 8)
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "Fvalue = ((value - " & CStr(MessageSignalRow("Offset")).Replace(",", ".") & ") / " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & ") + 0.5")
-                                                    If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                    If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                         FunktioneDesInculdeCodeArray.Add(strEinzug & "Fvalue = value")
                                                         FunktioneDesInculdeCodeArray.Add(strEinzug & "Ivalue = CAST_FLOATTOLONG(Fvalue)")
                                                     Else
@@ -1051,14 +1051,14 @@ Partial Public Class J_frmMain
                                                     SimulinkWriteCodeArray.Add(strEinzug & "Fvalue = ((double(" & strSignalname & ") - " & CStr(MessageSignalRow("Offset")).Replace(",", ".") & ") / " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & ");")
 
                                                     If Not CBool(MessageSignalRow("internFormat")) Then
-                                                        If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                        If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                             ' typecast keeps the bit pattern rather than the
                                                             ' number, so only the low Length bits are copied
                                                             ' afterwards. A value of -10 as int32 becomes
                                                             ' 0xFFFFFFF6, so with Length 8 the bits of 246 are
                                                             ' written.
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(single(Fvalue),'uint32');")
-                                                        ElseIf CInt(MessageSignalRow("internTyp")) = 0 Then
+                                                        ElseIf CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Signed Then
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(int32(Fvalue),'uint32');")
                                                         Else
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(uint32(Fvalue),'uint32');")
@@ -1076,9 +1076,9 @@ Partial Public Class J_frmMain
                                                         SimulinkWriteCodeArray.Add("")
                                                     Else
                                                         'interne Formatierung unterscheidet sich.
-                                                        If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                        If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(single(Fvalue),'uint32');")
-                                                        ElseIf CInt(MessageSignalRow("internTyp")) = 0 Then
+                                                        ElseIf CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Signed Then
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(int32(Fvalue),'uint32');")
                                                         Else
                                                             SimulinkWriteCodeArray.Add(strEinzug & "Ivalue = typecast(uint32(Fvalue),'uint32');")
@@ -1216,7 +1216,7 @@ Partial Public Class J_frmMain
 
                                                 decEinzug()
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "NEXT i")
-                                                If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "Read_" & strSignalname & " = " & "CAST_LONGTOFLOAT" & "(ret) * " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & " + " & CStr(MessageSignalRow("Offset")).Replace(",", "."))
                                                 Else
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "Read_" & strSignalname & " = ret * " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & " + " & CStr(MessageSignalRow("Offset")).Replace(",", "."))
@@ -1245,7 +1245,7 @@ Partial Public Class J_frmMain
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "ret = ret OR SHIFT_LEFT(buffer1, " & CInt(MessageSignalRow("Length")) - 1 & "-i)")
                                                 decEinzug()
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "NEXT i")
-                                                If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "Read_" & strSignalname & " = " & "CAST_LONGTOFLOAT" & "(ret) * " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & " + " & CStr(MessageSignalRow("Offset")).Replace(",", "."))
                                                 Else
                                                     FunktioneDesInculdeCodeArray.Add(strEinzug & "Read_" & strSignalname & " = ret * " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & " + " & CStr(MessageSignalRow("Offset")).Replace(",", "."))
@@ -1258,7 +1258,7 @@ Partial Public Class J_frmMain
                                             ' = 9, plus 1 is 10, negated is -10. The result -10 *
                                             ' Multiplier + Offset then overwrites the unsigned
                                             ' result assigned above.
-                                            If CInt(MessageSignalRow("internTyp")) = 0 Then
+                                            If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Signed Then
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "buffer1 = 1")
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "buffer1 = SHIFT_LEFT(buffer1, " & CInt(MessageSignalRow("Length")) - 1 & ")")
                                                 FunktioneDesInculdeCodeArray.Add(strEinzug & "buffer2 = 0")
@@ -1297,7 +1297,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                                 SimulinkReadCodeArray.Add(strEinzug & "end")
 
-                                                If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                     SimulinkReadCodeArray.Add(strEinzug & strSignalname & "1 = typecast(ret,'single');")
                                                     If FloatSignal Then
                                                         ' The output type follows the Float column, not
@@ -1333,7 +1333,7 @@ Partial Public Class J_frmMain
                                                 decEinzug()
                                                 SimulinkReadCodeArray.Add(strEinzug & "end")
 
-                                                If CInt(MessageSignalRow("internTyp")) = 2 Then
+                                                If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Float Then
                                                     SimulinkReadCodeArray.Add(strEinzug & strSignalname & "1 = typecast(ret,'single');")
                                                     If FloatSignal Then
                                                         SimulinkReadCodeArray.Add(strEinzug & strSignalname & " = double(double(" & strSignalname & "1(1)) * " & CStr(MessageSignalRow("Multiplier")).Replace(",", ".") & " + " & CStr(MessageSignalRow("Offset")).Replace(",", ".") & ");")
@@ -1352,7 +1352,7 @@ Partial Public Class J_frmMain
                                             ' This is the same sign extension as the ADbasic
                                             ' Read_. ret1 is int32 so that the negation can hold
                                             ' -10 for ret 246 with Length 8.
-                                            If CInt(MessageSignalRow("internTyp")) = 0 Then
+                                            If CInt(MessageSignalRow("internTyp")) = DBCsignaltypes.DST_Signed Then
                                                 SimulinkReadCodeArray.Add(strEinzug & "buffer1 = uint32(1);")
                                                 SimulinkReadCodeArray.Add(strEinzug & "buffer1 = bitshift(buffer1, " & CInt(MessageSignalRow("Length")) - 1 & ");")
                                                 SimulinkReadCodeArray.Add(strEinzug & "buffer2 = uint32(0);")
@@ -1950,7 +1950,7 @@ Partial Public Class J_frmMain
                 'Erzeugen der Simulinkfiles pro CANdb in einem eigenen Ordner.
                 Dim StreamOutMFile As StreamWriter = Nothing
                 Dim MFileName As String = ""
-                Dim CANdbName As String = ""
+                Dim CANdbOrdner As String = ""
                 Dim strCANdbFile As String
                 Dim StreamOutMessageList As StreamWriter
                 Dim blnKopfzeileRead As Boolean
@@ -1965,17 +1965,17 @@ Partial Public Class J_frmMain
                         ' throws.
                         strCANdbFile = Path.GetFileName(Mid(line, InStr(line, "CANdbName:") + 10))
                         strCANdbFile = Mid(strCANdbFile, 1, InStr(strCANdbFile, ".dbc", CompareMethod.Text) - 1)
-                        CANdbName = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
+                        CANdbOrdner = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
                         ' CreateDirectory does nothing when the folder already exists, so several
                         ' messages of one CANdb share it.
-                        System.IO.Directory.CreateDirectory(CANdbName)
+                        System.IO.Directory.CreateDirectory(CANdbOrdner)
                         blnKopfzeileRead = True
                     End If
                     If InStr(line, "PopupMessages: ") <> 0 Then
                         strCANdbFile = Mid(line, InStr(line, "PopupMessages: ") + 15)
                         ' Every message of a CANdb rewrites this file. The popup list only grows
                         ' within a CANdb, so the last message leaves the complete list.
-                        StreamOutMessageList = New StreamWriter(CANdbName & "\ADcandbMessageList.txt", False, System.Text.Encoding.Default)
+                        StreamOutMessageList = New StreamWriter(CANdbOrdner & "\ADcandbMessageList.txt", False, System.Text.Encoding.Default)
                         StreamOutMessageList.Write(strCANdbFile)
                         StreamOutMessageList.Close()
                         blnKopfzeileRead = True
@@ -1991,7 +1991,7 @@ Partial Public Class J_frmMain
                         ' "Status", so the file is Read_Status.txt.
                         MFileName = Mid(line, InStr(line, " = ") + 8)
                         MFileName = Mid(MFileName, 1, InStr(MFileName, "(") - 1) & ".txt"
-                        StreamOutMFile = New StreamWriter(CANdbName & "\Read_" & MFileName, False, System.Text.Encoding.Default)
+                        StreamOutMFile = New StreamWriter(CANdbOrdner & "\Read_" & MFileName, False, System.Text.Encoding.Default)
                     End If
                     ' Marker lines are consumed rather than written. Lines before the first
                     ' function header have no open writer and are dropped. Each function header is
@@ -2013,7 +2013,7 @@ Partial Public Class J_frmMain
                         strCANdbFile = Mid(strCANdbFile, 1, InStr(strCANdbFile, ".dbc", CompareMethod.Text) - 1)
                         ' The folder is created only in the read pass, so that pass must run
                         ' before this one.
-                        CANdbName = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
+                        CANdbOrdner = Path.Combine(strFilename, "ADcandb_" & strCANdbFile)
                         blnKopfzeileWrite = True
                     End If
                     If InStr(line, "function ") <> 0 Then
@@ -2024,7 +2024,7 @@ Partial Public Class J_frmMain
                         ' Write_Status(Rpm,Temp)" gives Write_Status.txt.
                         MFileName = Mid(line, InStr(line, " = ") + 9)
                         MFileName = Mid(MFileName, 1, InStr(MFileName, "(") - 1) & ".txt"
-                        StreamOutMFile = New StreamWriter(CANdbName & "\Write_" & MFileName, False, System.Text.Encoding.Default)
+                        StreamOutMFile = New StreamWriter(CANdbOrdner & "\Write_" & MFileName, False, System.Text.Encoding.Default)
                     End If
                     If Not (StreamOutMFile Is Nothing) And Not blnKopfzeileWrite Then
                         StreamOutMFile.WriteLine(line)
