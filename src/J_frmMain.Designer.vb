@@ -15,7 +15,7 @@ Partial Class J_frmMain
         Me.lblSignal = New System.Windows.Forms.Label
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         Me.SaveFileDialog = New System.Windows.Forms.SaveFileDialog
-        Me.Panel2 = New System.Windows.Forms.Panel
+        Me.pnlCANdb = New System.Windows.Forms.Panel
         Me.J_lblSimulinkPfadMerker = New JKomponente.J_Label
         Me.J_chbAnsichtSelection = New JKomponente.J_CheckBox
         Me.J_chbAnsichtCANdb = New JKomponente.J_CheckBox
@@ -27,7 +27,7 @@ Partial Class J_frmMain
         Me.J_lblCANdbPfadMerker = New JKomponente.J_Label
         Me.J_lblSetupPfadMerker = New JKomponente.J_Label
         Me.Splitter1 = New System.Windows.Forms.Splitter
-        Me.Panel1 = New System.Windows.Forms.Panel
+        Me.pnlAuswahl = New System.Windows.Forms.Panel
         Me.MainMenu1 = New System.Windows.Forms.MainMenu(Me.components)
         Me.mnuDatei = New System.Windows.Forms.MenuItem
         Me.mnuNew = New System.Windows.Forms.MenuItem
@@ -59,7 +59,7 @@ Partial Class J_frmMain
         Me.mnuOnlinemodus = New System.Windows.Forms.MenuItem
         Me.mnuErstellen = New System.Windows.Forms.MenuItem
         Me.mnuOnline = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
+        Me.mnuHilfe = New System.Windows.Forms.MenuItem
         Me.mnuHelp_F1 = New System.Windows.Forms.MenuItem
         Me.mnuHelp_D = New System.Windows.Forms.MenuItem
         Me.mnuAbout = New System.Windows.Forms.MenuItem
@@ -68,7 +68,7 @@ Partial Class J_frmMain
         Me.tmrOnline = New System.Windows.Forms.Timer(Me.components)
         Me.J_InfoBox = New JKomponente.J_InfoBox
         Me.FolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog
-        Me.Panel2.SuspendLayout()
+        Me.pnlCANdb.SuspendLayout()
         Me.SuspendLayout()
         '
         'lblSignal
@@ -81,24 +81,24 @@ Partial Class J_frmMain
         Me.lblSignal.TabIndex = 33
         Me.lblSignal.Text = "Signalname"
         '
-        'Panel2
+        'pnlCANdb
         '
-        Me.Panel2.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel2.Controls.Add(Me.J_lblSimulinkPfadMerker)
-        Me.Panel2.Controls.Add(Me.J_chbAnsichtSelection)
-        Me.Panel2.Controls.Add(Me.J_chbAnsichtCANdb)
-        Me.Panel2.Controls.Add(Me.J_lblMessageID)
-        Me.Panel2.Controls.Add(Me.J_lblUnitID)
-        Me.Panel2.Controls.Add(Me.J_lblCANdbID)
-        Me.Panel2.Controls.Add(Me.J_lblFormatmerker)
-        Me.Panel2.Controls.Add(Me.J_lblIncludePfadMerker)
-        Me.Panel2.Controls.Add(Me.J_lblCANdbPfadMerker)
-        Me.Panel2.Controls.Add(Me.J_lblSetupPfadMerker)
-        Me.Panel2.Dock = System.Windows.Forms.DockStyle.Top
-        Me.Panel2.Location = New System.Drawing.Point(0, 0)
-        Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(816, 516)
-        Me.Panel2.TabIndex = 66
+        Me.pnlCANdb.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pnlCANdb.Controls.Add(Me.J_lblSimulinkPfadMerker)
+        Me.pnlCANdb.Controls.Add(Me.J_chbAnsichtSelection)
+        Me.pnlCANdb.Controls.Add(Me.J_chbAnsichtCANdb)
+        Me.pnlCANdb.Controls.Add(Me.J_lblMessageID)
+        Me.pnlCANdb.Controls.Add(Me.J_lblUnitID)
+        Me.pnlCANdb.Controls.Add(Me.J_lblCANdbID)
+        Me.pnlCANdb.Controls.Add(Me.J_lblFormatmerker)
+        Me.pnlCANdb.Controls.Add(Me.J_lblIncludePfadMerker)
+        Me.pnlCANdb.Controls.Add(Me.J_lblCANdbPfadMerker)
+        Me.pnlCANdb.Controls.Add(Me.J_lblSetupPfadMerker)
+        Me.pnlCANdb.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlCANdb.Location = New System.Drawing.Point(0, 0)
+        Me.pnlCANdb.Name = "pnlCANdb"
+        Me.pnlCANdb.Size = New System.Drawing.Size(816, 516)
+        Me.pnlCANdb.TabIndex = 66
         '
         'J_lblSimulinkPfadMerker
         '
@@ -198,17 +198,17 @@ Partial Class J_frmMain
         Me.Splitter1.TabIndex = 67
         Me.Splitter1.TabStop = False
         '
-        'Panel1
+        'pnlAuswahl
         '
-        Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.Panel1.Location = New System.Drawing.Point(0, 516)
-        Me.Panel1.Name = "Panel1"
-        Me.Panel1.Size = New System.Drawing.Size(816, 1)
-        Me.Panel1.TabIndex = 65
+        Me.pnlAuswahl.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.pnlAuswahl.Location = New System.Drawing.Point(0, 516)
+        Me.pnlAuswahl.Name = "pnlAuswahl"
+        Me.pnlAuswahl.Size = New System.Drawing.Size(816, 1)
+        Me.pnlAuswahl.TabIndex = 65
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuDatei, Me.mnuAnsicht, Me.mnuGruppe, Me.mnuEinstellungen, Me.mnuErstellen, Me.mnuOnline, Me.MenuItem8})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuDatei, Me.mnuAnsicht, Me.mnuGruppe, Me.mnuEinstellungen, Me.mnuErstellen, Me.mnuOnline, Me.mnuHilfe})
         '
         'mnuDatei
         '
@@ -379,11 +379,11 @@ Partial Class J_frmMain
         Me.mnuOnline.Shortcut = System.Windows.Forms.Shortcut.CtrlN
         Me.mnuOnline.Text = "Start bus monitor"
         '
-        'MenuItem8
+        'mnuHilfe
         '
-        Me.MenuItem8.Index = 6
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelp_F1, Me.mnuHelp_D, Me.mnuAbout, Me.mnuChangeLicense})
-        Me.MenuItem8.Text = "Help"
+        Me.mnuHilfe.Index = 6
+        Me.mnuHilfe.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuHelp_F1, Me.mnuHelp_D, Me.mnuAbout, Me.mnuChangeLicense})
+        Me.mnuHilfe.Text = "Help"
         '
         'mnuHelp_F1
         '
@@ -426,8 +426,8 @@ Partial Class J_frmMain
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(816, 517)
         Me.Controls.Add(Me.Splitter1)
-        Me.Controls.Add(Me.Panel2)
-        Me.Controls.Add(Me.Panel1)
+        Me.Controls.Add(Me.pnlCANdb)
+        Me.Controls.Add(Me.pnlAuswahl)
         Me.Controls.Add(Me.lblSignal)
         Me.Englisch = True
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -439,18 +439,18 @@ Partial Class J_frmMain
         Me.ShowInTaskbar = True
         Me.Speicherung = JKomponente.J_Form.enumSpeicherung.PfadNotwendig
         Me.Controls.SetChildIndex(Me.lblSignal, 0)
-        Me.Controls.SetChildIndex(Me.Panel1, 0)
-        Me.Controls.SetChildIndex(Me.Panel2, 0)
+        Me.Controls.SetChildIndex(Me.pnlAuswahl, 0)
+        Me.Controls.SetChildIndex(Me.pnlCANdb, 0)
         Me.Controls.SetChildIndex(Me.Splitter1, 0)
-        Me.Panel2.ResumeLayout(False)
-        Me.Panel2.PerformLayout()
+        Me.pnlCANdb.ResumeLayout(False)
+        Me.pnlCANdb.PerformLayout()
         Me.ResumeLayout(False)
 
     End Sub
     Friend WithEvents J_chbAnsichtSelection As JKomponente.J_CheckBox
     Friend WithEvents J_chbAnsichtCANdb As JKomponente.J_CheckBox
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHilfe As System.Windows.Forms.MenuItem
     Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents J_lblSimulinkPfadMerker As JKomponente.J_Label
     Friend WithEvents mnuChangeLicense As System.Windows.Forms.MenuItem

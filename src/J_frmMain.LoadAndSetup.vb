@@ -40,13 +40,13 @@ Partial Public Class J_frmMain
         End If
 
         dgCANdb = New datagrid_custom
-        dgCANdb.Parent = Panel2
+        dgCANdb.Parent = pnlCANdb
         dgCANdb.Dock = DockStyle.Fill
         dgCANdb.ParentRowsBackColor = Color.LightGray
         dgCANdb.Name = "dgCANDB"
 
         dgSelection = New datagrid_custom
-        dgSelection.Parent = Panel1
+        dgSelection.Parent = pnlAuswahl
         dgSelection.Dock = DockStyle.Fill
         dgSelection.ParentRowsBackColor = Color.LightGray
         dgSelection.Name = "dgSelection"

@@ -50,27 +50,27 @@ Partial Public Class J_frmMain
 
   Private Sub PanelsAnordnen()
     If mnuCANdb.Checked = True Then
-      Panel2.Height = Me.ClientSize.Height
-      Panel2.Top = 0
-      Panel2.Visible = True
-      Panel1.Visible = False
+      pnlCANdb.Height = Me.ClientSize.Height
+      pnlCANdb.Top = 0
+      pnlCANdb.Visible = True
+      pnlAuswahl.Visible = False
     End If
 
     If mnuAuswahl.Checked = True Then
-      Panel1.Height = Me.ClientSize.Height
-      Panel1.Top = 0
-      Panel1.Visible = True
-      Panel2.Visible = False
+      pnlAuswahl.Height = Me.ClientSize.Height
+      pnlAuswahl.Top = 0
+      pnlAuswahl.Visible = True
+      pnlCANdb.Visible = False
     End If
 
     ' Runs last so that when both views are checked it overrides the full-height layouts above.
     If mnuCANdb.Checked = True And mnuAuswahl.Checked = True Then
       ' For example, a height of 400 gives 399 / 2 = 199.5, which CInt rounds to even, giving 200.
-      Panel2.Height = CInt((Me.ClientSize.Height - 1) / 2)
-      Panel1.Top = Panel2.Top + Panel2.Height
-      Panel1.Height = Panel2.Height
-      Panel1.Visible = True
-      Panel2.Visible = True
+      pnlCANdb.Height = CInt((Me.ClientSize.Height - 1) / 2)
+      pnlAuswahl.Top = pnlCANdb.Top + pnlCANdb.Height
+      pnlAuswahl.Height = pnlCANdb.Height
+      pnlAuswahl.Visible = True
+      pnlCANdb.Visible = True
     End If
   End Sub
 

@@ -44,11 +44,11 @@ Partial Public Class J_frmMain
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents lblSignal As System.Windows.Forms.Label
     Friend WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents pnlCANdb As System.Windows.Forms.Panel
     Friend WithEvents dgCANdb As ADCANdb.datagrid_custom
     Friend WithEvents dgSelection As ADCANdb.datagrid_custom
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
-    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents pnlAuswahl As System.Windows.Forms.Panel
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents mnuSetupLaden As System.Windows.Forms.MenuItem
     Friend WithEvents mnuErstellen As System.Windows.Forms.MenuItem

@@ -295,13 +295,13 @@ Public Class CANdbGrid
                 If Not frmMain.mnuCANdb.Checked Then frmMain.mnuCANdb.PerformClick()
                 If Not frmMain.mnuAuswahl.Checked Then frmMain.mnuAuswahl.PerformClick()
             End Sub)
-        Assert.True(Lies(Function() frmMain.Panel1.Visible AndAlso frmMain.Panel2.Visible))
+        Assert.True(Lies(Function() frmMain.pnlAuswahl.Visible AndAlso frmMain.pnlCANdb.Visible))
         Tue(Sub() frmMain.mnuCANdb.PerformClick())
-        Assert.Equal("False True", Lies(Function() frmMain.Panel2.Visible & " " & frmMain.Panel1.Visible))
+        Assert.Equal("False True", Lies(Function() frmMain.pnlCANdb.Visible & " " & frmMain.pnlAuswahl.Visible))
         Tue(Sub() frmMain.mnuAuswahl.PerformClick())
         Assert.Equal("False True", Lies(Function() frmMain.mnuCANdb.Checked & " " & frmMain.mnuAuswahl.Checked))
         Tue(Sub() frmMain.mnuCANdb.PerformClick())
-        Assert.True(Lies(Function() frmMain.Panel1.Visible AndAlso frmMain.Panel2.Visible))
+        Assert.True(Lies(Function() frmMain.pnlAuswahl.Visible AndAlso frmMain.pnlCANdb.Visible))
     End Sub
 
     <Fact>
