@@ -22,8 +22,8 @@ Module DateiLesen
         Dim myreader As IO.StreamReader
         Dim message As J_frmMain.QuellMessage
         Dim Counter As Long
-        Dim tempstring As String
-        Dim tempstring2 As String
+        Dim strMessageZeile As String
+        Dim strSignalZeile As String
         Dim Quelfile As J_frmMain.Quellfile
         Dim Messageanzahl As Long
 
@@ -55,20 +55,20 @@ Module DateiLesen
         For Counter = 0 To Messageanzahl - 1
 
 
-            tempstring = Nutzdaten("BO_ ", aktuellePosition)
+            strMessageZeile = Nutzdaten("BO_ ", aktuellePosition)
             ' Messages with this id are skipped here and also left out of the count in
             ' GetNumberOfMessages. Counter -= 1 keeps the skip from using up one of the counted
             ' messages, so both places must apply the same test.
-            If Mid(tempstring, 1, 10) = "3221225472" Then
+            If Mid(strMessageZeile, 1, 10) = "3221225472" Then
                 Counter -= 1
             Else
 
 
-                message = FuelleMessageFeld(tempstring)
-                tempstring2 = Nutzdaten("SG_ ", aktuellePosition, True)
-                Do While tempstring2 <> ""
-                    FuelleSignalFeld(tempstring2, message)
-                    tempstring2 = Nutzdaten("SG_ ", aktuellePosition, True)
+                message = FuelleMessageFeld(strMessageZeile)
+                strSignalZeile = Nutzdaten("SG_ ", aktuellePosition, True)
+                Do While strSignalZeile <> ""
+                    FuelleSignalFeld(strSignalZeile, message)
+                    strSignalZeile = Nutzdaten("SG_ ", aktuellePosition, True)
                 Loop
             End If
         Next
@@ -224,7 +224,7 @@ Module DateiLesen
     Private Function Nutzdaten(ByVal Bezeichnung As String, ByRef StartLinie As Long, Optional ByVal singleline As Boolean = False) As String
 
         Dim zaehler As Long
-        Dim bestanz As Long
+        Dim lngLeerzeichen As Long
         Dim strTemp As String
 
         zaehler = 0
@@ -251,8 +251,8 @@ Module DateiLesen
         ' Past the last line the text is empty, as at a blank line.
         If arlBuffer.Count <= StartLinie Then GoTo NutzdatenEND
 
-        bestanz = InStr(2, CStr(arlBuffer.Item(CInt(StartLinie))), " ")
-        strTemp = Mid(CStr(arlBuffer.Item(CInt(StartLinie))), CInt(bestanz + 1))
+        lngLeerzeichen = InStr(2, CStr(arlBuffer.Item(CInt(StartLinie))), " ")
+        strTemp = Mid(CStr(arlBuffer.Item(CInt(StartLinie))), CInt(lngLeerzeichen + 1))
         strTemp = strTemp.Trim
 
         StartLinie += 1

@@ -479,26 +479,26 @@ Partial Public Class J_frmMain
          Optional ByVal intCANdbId As Integer = -1, _
          Optional ByVal blnLinking As Boolean = False, _
          Optional ByVal blnCANdb_CANdbAktiv As Boolean = False)
-        Dim r_th As DataRow()
+        Dim rTreffer As DataRow()
         '******************************** Hinzufügen der UnitNamen **********************************************
-        r_th = tCANdb.Select("CANdbName = '" & Replace(strCANdbName, "'", "''") & "'")
+        rTreffer = tCANdb.Select("CANdbName = '" & Replace(strCANdbName, "'", "''") & "'")
 
         ' With blnLinking the first row of the table is renamed, so at least one row must exist.
         ' The early exit below is taken only when the table holds exactly one row. Renaming to a
         ' name another row already has breaks the unique constraint.
         If blnLinking = True Then 'nur für "finishings"
-            r_th = tCANdb.Select()
-            r_th(0)("CANdbName") = strCANdbName
-            r_th(0)("CANdbAktiv") = blnCANdb_CANdbAktiv
+            rTreffer = tCANdb.Select()
+            rTreffer(0)("CANdbName") = strCANdbName
+            rTreffer(0)("CANdbAktiv") = blnCANdb_CANdbAktiv
             'Unterschiedliche Non-NULL-Dimension bei Unit! 2*
-            r_th(0)("Dummy") = ""
+            rTreffer(0)("Dummy") = ""
         End If
 
         ' The name is already present, so no new row is made. The row is only marked as present
         ' and becomes current.
-        If r_th.Length = 1 Then
-            aktCANdbindex = r_th(0)("CANdbId")
-            r_th(0)("CANdbVorhanden") = True
+        If rTreffer.Length = 1 Then
+            aktCANdbindex = rTreffer(0)("CANdbId")
+            rTreffer(0)("CANdbVorhanden") = True
             Exit Sub
         End If
         Dim rDRow As DataRow = tCANdb.NewRow
@@ -534,17 +534,17 @@ Partial Public Class J_frmMain
         Optional ByVal blnUnitAktiv As Boolean = False, _
         Optional ByVal intUnitCANdb As Integer = -1, _
         Optional ByVal intUnitId As Integer = -1)
-        Dim r_th As DataRow()
+        Dim rTreffer As DataRow()
 
         '******************************** Hinzufügen der UnitNamen **********************************************
-        r_th = tUnit.Select("UnitCANdb = " & If(intUnitCANdb <> -1, intUnitCANdb, aktCANdbindex).ToString & " AND Unitname = '" & Replace(strUnitName, "'", "''") & "'")
+        rTreffer = tUnit.Select("UnitCANdb = " & If(intUnitCANdb <> -1, intUnitCANdb, aktCANdbindex).ToString & " AND Unitname = '" & Replace(strUnitName, "'", "''") & "'")
         ' The lookup is limited to the given CANdb, else to aktCANdbindex, so the same unit name
         ' under two CANdb files gives two separate rows.
-        If r_th.Length = 1 Then
-            aktUnitindex = r_th(0)("UnitId")
-            r_th(0)("UnitVorhanden") = True
+        If rTreffer.Length = 1 Then
+            aktUnitindex = rTreffer(0)("UnitId")
+            rTreffer(0)("UnitVorhanden") = True
             'Unterschiedliche Non-NULL-Dimension bei Unit! 2*
-            r_th(0)("Dummy") = ""
+            rTreffer(0)("Dummy") = ""
             Exit Sub
         End If
         Dim rDRow As DataRow = tUnit.NewRow
