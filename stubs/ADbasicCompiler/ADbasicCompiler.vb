@@ -1,8 +1,8 @@
 ' Stand-in for the device's compiler program (ADbasicCompiler.exe, and ADbasic_C.exe for T12): written
-' from its call in ADCANdb (J_frmMain.BusMonitorAndMenus.vb mnuOnline_Click), not the original. It compiles nothing: it
-' reads the processor switch (/P9 .. /P12) and the source file, and writes the process file beside the
-' source, named from it with the extension "T" & the processor in hex & the source's Process_Number
-' (P11 and process 1: .TB1); or <source>.ERR when the source can't be read.
+' from its call in ADCANdb (J_frmMain.BusMonitorAndMenus.vb mnuOnline_Click), not the original. It
+' compiles nothing: it reads the processor switch (/P9 .. /P12) and the source file, and writes the
+' process file beside the source, named from it with the extension "T" & the processor in hex & the
+' source's Process_Number (P11 and process 1: .TB1); or <source>.ERR when the source can't be read.
 Imports System.IO
 Imports System.Text.RegularExpressions
 
