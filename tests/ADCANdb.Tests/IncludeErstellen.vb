@@ -118,7 +118,6 @@ Public Class IncludeErstellen
     Public Sub EachSystemHasItsIncludeAndItsCalls(ByVal strSystem As String, ByVal strInclude As String, ByVal strAufruf As String)
         Optionen(strSystem, Sub()
                                 frmADwin.J_rtnMessageboxDynamisch.Checked = True
-                                frmADwin.J_ChbDatenglobal.Checked = True
                             End Sub)
         Dim strOrdner As String = Erstelle("Motor11.dbc")
         Assert.Equal("Motor.DEF Motor.abp Motor.inc Motor.set Motor_msgadmin.bas Motor_work.bas", Dateien(strOrdner))
@@ -232,7 +231,6 @@ Public Class IncludeErstellen
     Public Sub DynamicModeStopsOnMixedIdLengths()
         Optionen("ADwinPro", Sub()
                                  frmADwin.J_rtnMessageboxDynamisch.Checked = True
-                                 frmADwin.J_ChbDatenglobal.Checked = True
                              End Sub)
         Dim sichtbar As New List(Of Boolean)
         Dim strOrdner As String = Erstelle("Motor.dbc", Stopp(sichtbar))
@@ -263,7 +261,6 @@ Public Class IncludeErstellen
     Public Sub DynamicBoxesWithASingleMessageWithoutSignals()
         Optionen("ADwinPro", Sub()
                                  frmADwin.J_rtnMessageboxDynamisch.Checked = True
-                                 frmADwin.J_ChbDatenglobal.Checked = True
                              End Sub)
         Dim strOrdner As String = NeuerOrdner()
         File.WriteAllText(Path.Combine(strOrdner, "Ping.dbc"), "BU_: Engine" & vbLf & vbLf & "BO_ 100 Ping: 0 Engine" & vbLf)
