@@ -492,6 +492,8 @@ Partial Public Class J_frmMain
             rTreffer(0)("CANdbAktiv") = blnCANdb_CANdbAktiv
             'Unterschiedliche Non-NULL-Dimension bei Unit! 2*
             rTreffer(0)("Dummy") = ""
+            ' The grid may hold the row in edit; Select searches only the ended values.
+            rTreffer(0).EndEdit()
         End If
 
         ' The name is already present, so no new row is made. The row is only marked as present

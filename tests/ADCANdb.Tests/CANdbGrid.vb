@@ -124,6 +124,10 @@ Public Class CANdbGrid
         Assert.Equal(Daten("Motor2.dbc"), Namen(frmMain.tCANdb, "CANdbName"))
         Assert.Equal("EngSpeed EngTemp Counter Voltage Boost Mode", Namen(frmMain.tSignal, "SignalName"))
         Assert.Equal("EngSpeed EngTemp Counter Voltage", Namen(frmMain.tSignal, "SignalName", "SignalAktiv"))
+        ' the linked CANdb is found under its new name
+        Tue(Sub() frmMain.mnuCANdbUpdaten.PerformClick())
+        Assert.Equal(Daten("Motor2.dbc"), Namen(frmMain.tCANdb, "CANdbName"))
+        Assert.Equal(6, Zeilen(frmMain.tSignal, "").Length)
     End Sub
 
     <Fact>
